@@ -282,6 +282,12 @@ Partial Public Class Form1
 
     End Function
 
+    ' .dbx message block header: self offset and block size (8 bytes), data length (4), next-block
+    ' offset (4); the data starts at +16.
+    Private Const LenOfSF As Integer = 8
+    Private Const LenOfBodySize As Integer = 4
+    Private Const LenOfNextAddr As Integer = 4
+
     ''' <summary>
     ''' Block layout: an LenOfSF-byte field, then the body size, then the next address, then the
     ''' body. The body is read into WordFactor. ReadSize is always 0 because GetVal only assembles a

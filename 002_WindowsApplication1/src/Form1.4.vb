@@ -86,7 +86,7 @@ Partial Public Class Form1
         Dim my_datetime As DateTime = Nothing
         Dim result As String = Nothing
         Try
-            Dim ntp As String = "130.69.251.23"
+            Dim ntp As String = My.Settings.NtpServer
 
             ServerAddress = Dns.GetHostEntry(ntp).AddressList(0)
             IPEndPointNtp = New IPEndPoint(ServerAddress, 123)

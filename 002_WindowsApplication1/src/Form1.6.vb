@@ -10,7 +10,7 @@ Partial Public Class Form1
     ''' WaitLoop failed, and 2 when ChkDB returned nonzero. It throws when the chosen present never
     ''' appears before the retry loop ends.
     ''' </summary>
-    Private Function ApplyPage1(ByRef ClickLineInfo1 As ClickLineInfo, ByRef objIE, ByRef Connection, ByVal IsPlanChkDone As Boolean)
+    Private Function ApplyPage1(ByRef ClickLineInfo1 As ClickLineInfo, ByRef objIE As Object, ByRef Connection As Object, ByVal IsPlanChkDone As Boolean)
         Dim ClickedLine As String 'クリックオブジェクト判定キー
         Dim PresentNLineFlg As Byte = 0 '１：プレゼント名一致 0:不一致
         ' 0 means no match, 1 means the h3 title matched, and 2 means the entry period was read
@@ -212,7 +212,7 @@ Partial Public Class Form1
     ''' loop. The return is 0, or 1 for a timeout after submit, 2 for a duplicate or error page, and
     ''' 3 for bad credentials.
     ''' </summary>
-    Private Function ApplyPage2(ByRef ClickLineInfo1 As ClickLineInfo, ByRef objIE) As Object
+    Private Function ApplyPage2(ByRef ClickLineInfo1 As ClickLineInfo, ByRef objIE As Object) As Object
         Dim objElement As Object
         Dim objForm As Object
         Dim objInput As Object

@@ -1,0 +1,3 @@
+Public Class MailContent1
+
+End Class

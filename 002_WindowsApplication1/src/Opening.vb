@@ -1,0 +1,3 @@
+Public Class Opening
+
+End Class

@@ -1,0 +1,29 @@
+#!/usr/bin/env bash
+# Starts one program under Xvfb with the stand-ins it needs, from its exe's folder, which stands for
+# the Windows drive: "C:\Documents and Settings\<user>\..." is "C:/Documents and Settings/<user>/..."
+# there (MONO_IOMAP=all). Usage: bash stubs/start.sh 001_MailManager | 002_WindowsApplication1
+# MAIL_IDENTITY={guid} lays out that mail identity and its Outlook Express folder for MailManager.
+set -euo pipefail
+top=$(cd "$(dirname "$0")/.." && pwd)
+program=${1:?001_MailManager or 002_WindowsApplication1}
+exe=$(basename "$top/$program"/src/*.vbproj .vbproj)
+dotnet build "$top/$program/src/$exe.vbproj" -nologo -v q
+dir="$top/$program/src/bin/Debug"
+user=$(id -un)
+mkdir -p "$dir/C:/Documents and Settings/$user/log"
+if [ -n "${MAIL_IDENTITY:-}" ]; then
+    id=$(echo "$MAIL_IDENTITY" | tr A-Z a-z)
+    mkdir -p "$HOME/.mono/registry/CurrentUser/identities/$id"
+    folder="$dir/C:/Documents and Settings/$user/Local Settings/Application Data/Identities/$id/Microsoft/Outlook Express"
+    mkdir -p "$folder"
+    # Mono maps backslashes when it opens a file but not in Directory.Exists: a link of the literal name.
+    ln -sfn "$folder" "$dir/C:\\Documents and Settings\\$user\\Local Settings\\Application Data\\Identities\\$id\\Microsoft\\Outlook Express\\"
+fi
+export MONO_IOMAP=all TZ=Asia/Tokyo
+if [ "$exe" = WindowsApplication1 ]; then
+    dotnet build "$top/stubs/NtpStandIn/NtpStandIn.vbproj" -nologo -v q
+    mono "$top/stubs/NtpStandIn/bin/Debug/NtpStandIn.exe" > /dev/null &
+    trap "kill $!" EXIT
+fi
+cd "$dir"
+xvfb-run -a -s "-screen 0 1600x1000x24" mono "$exe.exe"

@@ -1,0 +1,54 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Microsoft.VisualBasic.PowerPacks
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>The running WindowsApplication1, started once through Module1.Main with the NTP stand-in running.</summary>
+Public Module ProgramRun
+    Private started As Form
+
+    Public Function Start() As Form
+        If started IsNot Nothing Then Return started
+        Directory.CreateDirectory(Path.Combine(UserFolder(), "log"))
+        Using seed = FreshDatabase(ConnectionString())
+            Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP) VALUES (?, ?)", "taro@example.jp", "ShopA")
+            Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP) VALUES (?, ?)", "taro@example.jp", "ShopB")
+            Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP) VALUES (?, ?)", "hanako@example.jp", "ShopC")
+        End Using
+        started = UiHost.Start(GetType(WindowsApplication1.Form1).Assembly)
+        Return started
+    End Function
+
+    ''' <summary>The program's own connection string (Form1.SetConnectionString), read from a form that is never shown.</summary>
+    Public Function ConnectionString() As String
+        Using f As New WindowsApplication1.Form1
+            Control(Of TextBox)(f, "LogDir").Text = Path.GetTempFileName()
+            Return CStr(GetType(WindowsApplication1.Form1).GetMethod("SetConnectionString", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing))
+        End Using
+    End Function
+
+    Public Function Lamp(ByVal form As Form, ByVal name As String) As Drawing.Color
+        Return OnUi(Function() CType(Field(form, name), OvalShape).FillColor)
+    End Function
+End Module
+
+Public Class StartTests
+    <Fact>
+    Public Sub StartColoursLampsFillsCombosAndIds()
+        Dim form = ProgramRun.Start()
+        Assert.Null(FindForm("MessageBoxForm"))
+        Assert.True(Loaded(form))
+        WaitFor(Function() Not OnUi(Function() FindForm("Opening").Visible))
+        For Each lampName As String In {"NetEnv", "AdminEnv", "IEVersion"}
+            Assert.Equal(Drawing.Color.Lime, Lamp(form, lampName))
+        Next
+        Assert.True(OnUi(Function() Control(Of Button)(form, "StartBtn").Enabled))
+        Assert.Equal({"hanako@example.jp", "taro@example.jp"}, OnUi(Function() Control(Of ComboBox)(form, "IdInfo2").Items.Cast(Of String).OrderBy(Function(s) s, StringComparer.Ordinal).ToArray()))
+        Assert.True(OnUi(Function() Control(Of ComboBox)(form, "Combo_Pref").Items.Count) > 40)
+        Assert.Equal("新着順", OnUi(Function() Control(Of ComboBox)(form, "ComboNarabi").Text))
+        Dim log As String = OnUi(Function() Control(Of TextBox)(form, "LogDir").Text)
+        Assert.Contains("Load Start", File.ReadAllText(log, Text.Encoding.GetEncoding("Shift_JIS")))
+    End Sub
+End Class
