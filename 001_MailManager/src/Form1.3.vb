@@ -234,8 +234,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Follows a chain of blocks from CurrentAdr until a block's next address is 0. CurrentAdr is
     ''' ByRef and is left at the value OneBlockData returns for the final block. Only the first
-    ''' NumOfBlock blocks that are not flagged as final are appended. Later blocks are still walked
-    ''' through.
+    ''' NumOfBlock blocks are appended, the final one with its data length only. Later blocks are
+    ''' still walked through.
     ''' </summary>
     Private Function GetOneMsg(ByRef CurrentAdr As Integer, ByRef FileNum As Integer, ByVal NumOfBlock As Integer, ByRef FileSize As Long)
         Dim MailBody(511) As Byte
@@ -269,7 +269,7 @@ Partial Public Class Form1
                 Endpos = MailBody.Length + TmpArray2.Length - 1
             End If
             BlockNo = BlockNo + 1
-            If NumOfBlock >= BlockNo And EndFlag = 0 Then
+            If NumOfBlock >= BlockNo Then
                 ReDim Preserve TmpArray2(Endpos)
                 Array.Copy(MailBody, 0, TmpArray2, StartPos, MailBody.Length)
             Else
@@ -306,6 +306,8 @@ Partial Public Class Form1
         ' A next address of 0 marks the last block of the chain.
         If NextAddr = 0 Then
             EndFlag = 1
+            ' The last block is cut to its data, so no bytes left from the block before follow it.
+            ReDim Preserve WordFactor(Math.Min(BodySize, WordFactor.Length) - 1)
             NextAddr = SeekPos + LenOfSF + LenOfBodySize
         End If
         Return NextAddr

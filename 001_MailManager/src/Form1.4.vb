@@ -267,6 +267,9 @@ FileClose1:
 
 
         CreateMailFolderList(Combo_ML_Folder3)
+        ' The folder list of the application answer (Button6); without a mail folder the message
+        ' above is not shown twice.
+        If Button4.Enabled Then CreateMailFolderList(Combo_ML_Folder2)
         DataGridView1.Columns.Add(column)
         DataGridView1.Visible = False
         OvalShape1.Visible = False

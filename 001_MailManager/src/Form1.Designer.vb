@@ -474,13 +474,12 @@ Partial Class Form1
         'Button6
         '
         Me.Button6.Font = New System.Drawing.Font("MS UI Gothic", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.Button6.Location = New System.Drawing.Point(816, 205)
+        Me.Button6.Location = New System.Drawing.Point(800, 181)
         Me.Button6.Name = "Button6"
-        Me.Button6.Size = New System.Drawing.Size(94, 39)
+        Me.Button6.Size = New System.Drawing.Size(94, 24)
         Me.Button6.TabIndex = 149
         Me.Button6.Text = "応募時回答"
         Me.Button6.UseVisualStyleBackColor = True
-        Me.Button6.Visible = False
         '
         'Button_CSV
         '
@@ -774,16 +773,17 @@ Partial Class Form1
         '
         Me.Combo_ML_Folder2.Font = New System.Drawing.Font("MS UI Gothic", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Combo_ML_Folder2.FormattingEnabled = True
-        Me.Combo_ML_Folder2.Location = New System.Drawing.Point(1198, 147)
+        Me.Combo_ML_Folder2.Location = New System.Drawing.Point(588, 181)
         Me.Combo_ML_Folder2.Name = "Combo_ML_Folder2"
         Me.Combo_ML_Folder2.Size = New System.Drawing.Size(135, 24)
         Me.Combo_ML_Folder2.TabIndex = 111
         '
         'Button_Tosen_Stop
         '
-        Me.Button_Tosen_Stop.Location = New System.Drawing.Point(1125, 147)
+        Me.Button_Tosen_Stop.Font = New System.Drawing.Font("MS UI Gothic", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Button_Tosen_Stop.Location = New System.Drawing.Point(728, 181)
         Me.Button_Tosen_Stop.Name = "Button_Tosen_Stop"
-        Me.Button_Tosen_Stop.Size = New System.Drawing.Size(67, 39)
+        Me.Button_Tosen_Stop.Size = New System.Drawing.Size(67, 24)
         Me.Button_Tosen_Stop.TabIndex = 110
         Me.Button_Tosen_Stop.Text = "停止"
         Me.Button_Tosen_Stop.UseVisualStyleBackColor = True
