@@ -337,7 +337,7 @@ ML_OnOff_Exit:
             Do While i <= DataGridView1.RowCount - 1
 
                 If DataGridView1.Item(0, i).Value = True Then
-                    DataGridView1.Rows.RemoveAt(i)
+                    BindingSource1.RemoveAt(i)
                     Application.DoEvents()
                     System.Threading.Thread.Sleep(10)
 
@@ -429,8 +429,8 @@ ML_OnOff_Exit:
                 d = DataGridView1.ColumnCount
                 ' y2 is the index of the last column, so no comma is written after the last field.
                 Dim y2 As Integer = d - 1
-                ' The header has 11 fixed names. Data rows have ColumnCount - 1 fields, skipping
-                ' the tick column, so they line up only when the grid has 12 columns.
+                ' The header names the 12 query columns. Data rows have ColumnCount - 1 fields,
+                ' skipping the tick column.
                 sw.Write(" ID,")
                 sw.Write("ホテル名,")
                 sw.Write("懸賞内容,")
@@ -441,6 +441,7 @@ ML_OnOff_Exit:
                 sw.Write("応募日,")
                 sw.Write("受付開始日,")
                 sw.Write("受付終了日,")
+                sw.Write("受付番号,")
                 sw.Write("メルマガ")
                 sw.Write(vbCrLf)
 
