@@ -19,11 +19,21 @@ if [ -n "${MAIL_IDENTITY:-}" ]; then
     # Mono maps backslashes when it opens a file but not in Directory.Exists: a link of the literal name.
     ln -sfn "$folder" "$dir/C:\\Documents and Settings\\$user\\Local Settings\\Application Data\\Identities\\$id\\Microsoft\\Outlook Express\\"
 fi
-export MONO_IOMAP=all TZ=Asia/Tokyo
+# Addresses handed to the desktop go to the xdg-open stand-in, recorded in ~/opener.log.
+dotnet build "$top/stubs/Opener/Opener.vbproj" -nologo -v q
+export MONO_IOMAP=all TZ=Asia/Tokyo PATH="$top/stubs/Opener:$PATH"
 if [ "$exe" = WindowsApplication1 ]; then
-    dotnet build "$top/stubs/NtpStandIn/NtpStandIn.vbproj" -nologo -v q
+    for s in NtpStandIn SmtpStandIn; do dotnet build "$top/stubs/$s/$s.vbproj" -nologo -v q; done
+    # The SMTP stand-in's certificate is made now and trusted in Mono's store (README).
+    smtp=$HOME/smtp-standin
+    mkdir -p "$smtp"
+    openssl req -x509 -newkey rsa:2048 -nodes -days 30 -subj /CN=localhost -addext "subjectAltName=DNS:localhost,DNS:127.0.0.1,IP:127.0.0.1" -keyout "$smtp/smtp.key" -out "$smtp/smtp.pem" 2> /dev/null
+    openssl pkcs12 -export -legacy -in "$smtp/smtp.pem" -inkey "$smtp/smtp.key" -out "$smtp/smtp.pfx" -passout pass:
+    for i in 1 2; do cert-sync --quiet --user "$smtp/smtp.pem"; done
     mono "$top/stubs/NtpStandIn/bin/Debug/NtpStandIn.exe" > /dev/null &
-    trap "kill $!" EXIT
+    ntp=$!
+    mono "$top/stubs/SmtpStandIn/bin/Debug/SmtpStandIn.exe" 2525 notice@example.invalid secret "$smtp/mail" "$smtp/smtp.pfx" > /dev/null &
+    trap "kill $ntp $!" EXIT
 fi
 cd "$dir"
 xvfb-run -a -s "-screen 0 1600x1000x24" mono "$exe.exe"

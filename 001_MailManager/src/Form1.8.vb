@@ -366,7 +366,7 @@ ML_OnOff_Exit:
     Private Sub Button2_Click_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
             ' Opens the default mail program with only a body and no recipient.
-            System.Diagnostics.Process.Start("mailto:?body=＜ぐるぐる君について＞")
+            Process.Start("mailto:?body=＜ぐるぐる君について＞")
         Catch
             MsgBox("エラー")
 

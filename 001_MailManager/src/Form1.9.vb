@@ -781,7 +781,7 @@ Partial Public Class Form1
 
         LinkLabel1.LinkVisited = True
 
-        System.Diagnostics.Process.Start("http://site.example/tosen_sample.htm")
+        Process.Start("http://site.example/tosen_sample.htm")
 
     End Sub
 

@@ -311,7 +311,7 @@ Partial Public Class Form1
                     ' When no address was found, TmpStr is still "", so the mail opens with an
                     ' empty body. Any exception from starting the handler is caught below and
                     ' shown as a plain error box.
-                    System.Diagnostics.Process.Start("mailto:" & "info@support-desk.example" & "?cc=" & "&bcc=" & "&subject=ぐるぐるパスワード申請" & "&body=" & TmpStr)
+                    Process.Start("mailto:" & "info@support-desk.example" & "?cc=" & "&bcc=" & "&subject=ぐるぐるパスワード申請" & "&body=" & TmpStr)
                 End If
             End If
         Catch

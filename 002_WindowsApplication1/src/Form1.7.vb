@@ -317,7 +317,7 @@ Partial Public Class Form1
             ' Opens the system's default mail handler with a mailto URI that has no recipient. Any
             ' failure is reported in a message box.
             Dim mailtostr As String = "mailto:?body=?"
-            System.Diagnostics.Process.Start(mailtostr)
+            Process.Start(mailtostr)
         Catch
             MsgBox("エラー", , "ぐるぐる君")
         End Try

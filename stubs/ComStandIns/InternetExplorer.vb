@@ -20,14 +20,14 @@ Namespace ComStandIns
                 Return shown
             End Get
             Set(ByVal value As Boolean)
-                If value AndAlso Not shown AndAlso address IsNot Nothing Then DesktopOpener.Open(address)
+                If value AndAlso Not shown AndAlso address IsNot Nothing Then Process.Start(address)
                 shown = value
             End Set
         End Property
 
         Public Sub Navigate(ByVal url As String)
             address = url
-            If shown Then DesktopOpener.Open(url)
+            If shown Then Process.Start(url)
         End Sub
 
         Public Sub Quit()

@@ -35,7 +35,7 @@ Namespace MSMAPI
         End Sub
 
         Public Sub Send(Optional ByVal vDialog As Boolean = False)
-            ComStandIns.DesktopOpener.Open("mailto:" & RecipAddress &
+            Process.Start("mailto:" & RecipAddress &
                 "?subject=" & Uri.EscapeDataString(MsgSubject) &
                 "&body=" & Uri.EscapeDataString(MsgNoteText) &
                 "&attach=" & Uri.EscapeDataString(AttachmentPathName))

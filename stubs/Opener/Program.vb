@@ -1,5 +1,5 @@
 ' Stand-in for the desktop's handler of mailto: and http: addresses (mail program, web browser), which
-' this machine does not have: Mono's Process.Start with UseShellExecute runs `xdg-open ADDRESS` from PATH,
+' this machine does not have: the programs' Process.Start (Process.vb) runs `xdg-open ADDRESS` from PATH,
 ' and the xdg-open launcher beside this file runs this program, which appends each address as one line
 ' to the file named by OPENER_LOG (default ~/opener.log).
 Module Program

@@ -2,7 +2,7 @@
 ' through, which cannot be reached here: SMTP on 127.0.0.1 with STARTTLS and AUTH LOGIN / PLAIN for one
 ' user; each accepted message is stored as a .eml file.
 ' Usage: mono SmtpStandIn.exe port user password mailFolder certificate.pfx [pfxPassword]
-' (runs until killed; the client must trust the certificate, see README.md)
+' (runs until killed; the client must trust the certificate, see the project's README.md)
 Module Program
     ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591) ' one char per byte: messages are kept byte for byte
     Dim user, password, folder As String
