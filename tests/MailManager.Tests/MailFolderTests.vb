@@ -141,6 +141,7 @@ Public Class MailFolderTests
         End Using
         OnUi(Sub()
                  Control(Of TabControl)(form, "TabControl1").SelectedIndex = 0
+                 Control(Of Button)(form, "Button_Cancel_Cond").PerformClick()
                  Control(Of DateTimePicker)(form, "DateTimePicker1").Value = #1/1/2012#
                  Control(Of DateTimePicker)(form, "DateTimePicker2").Value = #12/31/2012#
                  Control(Of ComboBox)(form, "SearchColumn").SelectedItem = "懸賞内容"
