@@ -3,6 +3,7 @@
 # the Windows drive: "C:\Documents and Settings\<user>\..." is "C:/Documents and Settings/<user>/..."
 # there (MONO_IOMAP=all). Usage: bash stubs/start.sh 001_MailManager | 002_WindowsApplication1
 # MAIL_IDENTITY={guid} lays out that mail identity and its Outlook Express folder for MailManager.
+# SITE_ACCOUNTS="ID:PASSWORD ..." and SITE_PORT set the site stand-in's accounts and port.
 set -euo pipefail
 top=$(cd "$(dirname "$0")/.." && pwd)
 program=${1:?001_MailManager or 002_WindowsApplication1}
@@ -20,10 +21,18 @@ if [ -n "${MAIL_IDENTITY:-}" ]; then
     ln -sfn "$folder" "$dir/C:\\Documents and Settings\\$user\\Local Settings\\Application Data\\Identities\\$id\\Microsoft\\Outlook Express\\"
 fi
 export MONO_IOMAP=all TZ=Asia/Tokyo
+pids=""
 if [ "$exe" = WindowsApplication1 ]; then
     dotnet build "$top/stubs/NtpStandIn/NtpStandIn.vbproj" -nologo -v q
     mono "$top/stubs/NtpStandIn/bin/Debug/NtpStandIn.exe" > /dev/null &
-    trap "kill $!" EXIT
+    pids=$!
 fi
+# The site the browser forms visit, through the browser engine stand-in (mono-webkit, beside the exe).
+site="$top/stubs/SiteStandIn/bin/Debug"
+dotnet build "$top/stubs/SiteStandIn/SiteStandIn.vbproj" -nologo -v q
+mono "$site/SiteStandIn.exe" "${SITE_PORT:-8080}" "$site/newsletters.txt" ${SITE_ACCOUNTS:-taro@example.jp:taro1234} > /dev/null 2>&1 &
+pids="$pids $!"
+trap "kill $pids 2> /dev/null" EXIT
+export MONO_BROWSER_ENGINE=webkit SITE_STANDIN_URL=http://127.0.0.1:${SITE_PORT:-8080}
 cd "$dir"
 xvfb-run -a -s "-screen 0 1600x1000x24" mono "$exe.exe"

@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds both programs, the stand-ins and the tests, then runs each test assembly under Xvfb with
-# the stand-ins the programs need on this machine. Exits non-zero on any failure.
+# the stand-ins the programs need on this machine (the tests start the site stand-in themselves).
+# Exits non-zero on any failure.
 set -euo pipefail
 top=$(cd "$(dirname "$0")/.." && pwd)
 cd "$top"

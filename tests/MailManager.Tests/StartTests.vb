@@ -22,6 +22,7 @@ Public Module MailManagerRun
             Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP, PRESENT_NAME) VALUES (?, ?, ?)", "taro@example.jp", "ShopA", "Present A")
             Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP, PRESENT_NAME) VALUES (?, ?, ?)", "hanako@example.jp", "ShopB", "Present B")
         End Using
+        SiteRun.Start()
         started = UiHost.Start(GetType(MailManager.Form1).Assembly)
         Return started
     End Function

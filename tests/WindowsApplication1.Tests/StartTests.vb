@@ -17,6 +17,7 @@ Public Module ProgramRun
             Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP) VALUES (?, ?)", "taro@example.jp", "ShopB")
             Execute(seed, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP) VALUES (?, ?)", "hanako@example.jp", "ShopC")
         End Using
+        SiteRun.Start()
         started = UiHost.Start(GetType(WindowsApplication1.Form1).Assembly)
         Return started
     End Function

@@ -1,0 +1,26 @@
+Imports System.Windows.Forms
+
+''' <summary>W4: the login test logs out and in on the site stand-in through the program's WebBrowser form.</summary>
+Public Class LoginTestTests
+    Private Function LoginTest(ByVal form As Form, ByVal password As String) As String
+        OnUi(Sub()
+                 Control(Of ComboBox)(form, "IdInfo2").Text = SiteRun.Account
+                 Control(Of TextBox)(form, "PwInfo").Text = password
+             End Sub)
+        Post(Sub() Control(Of Button)(form, "Bt_Login_Test1").PerformClick())
+        Return Answer(timeoutMs:=120000)
+    End Function
+
+    <Fact>
+    Public Sub LoginTestShowsOkForTheAccountAndNgForAWrongPassword()
+        Dim form = ProgramRun.Start()
+        Dim label = Control(Of Label)(form, "Lbl_LoginChk1")
+
+        Assert.Equal("ログインできないIDです " & SiteRun.Account, LoginTest(form, "wrong-pass"))
+        Assert.Equal({"NG", Drawing.Color.Red.Name}, OnUi(Function() {label.Text, label.ForeColor.Name}))
+
+        Assert.Equal("ログインできるIDです " & SiteRun.Account, LoginTest(form, SiteRun.Password))
+        Assert.Equal({"OK", Drawing.Color.Black.Name}, OnUi(Function() {label.Text, label.ForeColor.Name}))
+        Assert.True(OnUi(Function() Control(Of Button)(form, "Bt_Login_Test1").Enabled))
+    End Sub
+End Class
