@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 
 ''' <summary>M8: newsletter subscribe / unsubscribe of the ticked rows through the WebBrowser1 form on the site stand-in.</summary>
 Public Class NewsletterTests
+    Implements IDisposable
     Private Shared seeded As Boolean
     Private ReadOnly form As Form = MailManagerRun.Start()
     Private ReadOnly grid As DataGridView = Control(Of DataGridView)(form, "DataGridView1")
@@ -16,6 +17,20 @@ Public Class NewsletterTests
                 Execute(c, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP, SHOP_URL, ML_STATUS) VALUES (?, ?, ?, 'OFF')", row(0), row(1), "http://travel.rakuten.co.jp/HOTEL/" & row(2) & "/" & row(2) & ".html")
             Next
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The run leaves the browser form hidden. Mono closes it when the test process ends, where the throw
+    ''' of its control's Disposed handler ("メルマガ画面が閉じられました") ends the process with 1; so it
+    ''' is closed here with that handler detached (the next run gets a new form).
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub()
+                 Dim browser As Form = FindForm("WebBrowser1")
+                 If browser Is Nothing Then Return
+                 browser.GetType().GetProperty("WebBrowser2", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).SetValue(browser, Nothing)
+                 browser.Close()
+             End Sub)
     End Sub
 
     ''' <summary>Searches the hotel names holding the keyword and ticks the given rows.</summary>
@@ -40,7 +55,9 @@ Public Class NewsletterTests
         Answer(DialogResult.Yes)
         Answer(DialogResult.Yes)
         If password IsNot Nothing Then AnswerInput(password)
-        Return Answer(timeoutMs:=timeoutMs)
+        Dim message As String = Answer(timeoutMs:=timeoutMs)
+        WaitFor(Function() OnUi(Function() Control(Of Button)(form, button).Enabled)) ' the click handler has ended
+        Return message
     End Function
 
     Private Function Status() As String()
@@ -91,6 +108,5 @@ Public Class NewsletterTests
         Assert.Equal("ユーザID・パスワードに誤りがあるか、登録されていません。", Run("Button_ML_Cancel", "wrong-pass", 120000))
         Assert.Equal(before, Saved())
         Assert.Equal(records, SiteRun.Records().Length)
-        Assert.True(OnUi(Function() Control(Of Button)(form, "Button_ML_Active").Enabled))
     End Sub
 End Class

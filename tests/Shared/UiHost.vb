@@ -74,11 +74,11 @@ Public Module UiHost
     ''' <summary>Waits for a modal message box, closes it with the answer and returns its text.</summary>
     Public Function Answer(Optional ByVal result As DialogResult = DialogResult.OK, Optional ByVal timeoutMs As Integer = 20000) As String
         Dim box As Form = WaitFor(Function() FindForm("MessageBoxForm"), timeoutMs)
-        Return OnUi(Function()
-                        Dim text As String = CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box))
-                        box.DialogResult = result
-                        Return text
-                    End Function)
+        Dim text As String = OnUi(Function() CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
+        OnUi(Sub() box.DialogResult = result)
+        ' The box's loop ends only after that call returns: wait until the box is closed.
+        WaitFor(Function() Not Application.OpenForms.Cast(Of Form).Contains(box))
+        Return text
     End Function
 
     ''' <summary>Waits for an input box (a form with one text box), types the text and presses OK.</summary>

@@ -8,7 +8,9 @@ Public Class LoginTestTests
                  Control(Of TextBox)(form, "PwInfo").Text = password
              End Sub)
         Post(Sub() Control(Of Button)(form, "Bt_Login_Test1").PerformClick())
-        Return Answer(timeoutMs:=120000)
+        Dim message As String = Answer(timeoutMs:=120000)
+        WaitFor(Function() OnUi(Function() Control(Of Button)(form, "Bt_Login_Test1").Enabled)) ' the click handler has ended
+        Return message
     End Function
 
     <Fact>
@@ -21,6 +23,5 @@ Public Class LoginTestTests
 
         Assert.Equal("ログインできるIDです " & SiteRun.Account, LoginTest(form, SiteRun.Password))
         Assert.Equal({"OK", Drawing.Color.Black.Name}, OnUi(Function() {label.Text, label.ForeColor.Name}))
-        Assert.True(OnUi(Function() Control(Of Button)(form, "Bt_Login_Test1").Enabled))
     End Sub
 End Class
