@@ -175,7 +175,7 @@ Partial Public Class Form1
 
 #End Region
 
-    Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Check_ML_Delete.CheckedChanged
 
         Debug.Print(Me.Check_ML_Delete.Enabled)
         My.Settings.Check_ML_Delete = Check_ML_Delete.Checked
@@ -240,6 +240,12 @@ Partial Public Class Form1
     Private Sub Combo_ML_Folder3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo_ML_Folder3.SelectedIndexChanged
 
         My.Settings.FolderTousen = Me.Combo_ML_Folder3.Text
+
+    End Sub
+
+    Private Sub Combo_ML_Folder2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Combo_ML_Folder2.SelectedIndexChanged
+
+        My.Settings.FolderOubo2 = Me.Combo_ML_Folder2.Text
 
     End Sub
 
@@ -615,7 +621,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub LogDir_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LogDir_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LogDir.TextChanged
 
         My.Settings.LogDir = Me.LogDir.Text
 

@@ -229,16 +229,22 @@ Public Class EntryListTests
     Public Sub FolderChoiceIsSavedOnCloseAndReadAtNextStart()
         ' A second window stands for the program's next start; the running one stays open for the other tests.
         Dim second As Form = OpenForm()
-        OnUi(Sub() Control(Of ComboBox)(second, "Combo_ML_Folder3").SelectedItem = "当選")
+        OnUi(Sub()
+                 Control(Of ComboBox)(second, "Combo_ML_Folder3").SelectedItem = "当選"
+                 Control(Of ComboBox)(second, "Combo_ML_Folder2").SelectedItem = "Inbox"
+             End Sub)
         CloseForm(second)
-        Dim saved = Directory.GetFiles(Environment.GetEnvironmentVariable("HOME"), "user.config", SearchOption.AllDirectories).Select(AddressOf File.ReadAllText)
-        Assert.Matches("name=""FolderTousen""[^>]*>\s*<value>当選</value>", String.Join("", saved))
-        ' Forget the value in memory and read the saved file, as a new process would.
+        Dim saved = String.Join("", Directory.GetFiles(Environment.GetEnvironmentVariable("HOME"), "user.config", SearchOption.AllDirectories).Select(AddressOf File.ReadAllText))
+        Assert.Matches("name=""FolderTousen""[^>]*>\s*<value>当選</value>", saved)
+        Assert.Matches("name=""FolderOubo2""[^>]*>\s*<value>Inbox</value>", saved)
+        Assert.Matches("name=""LogDir""[^>]*>\s*<value>C:\\Documents and Settings\\[^<]*\\Junkai.log</value>", saved)
+        ' Forget the values in memory and read the saved file, as a new process would.
         Dim settings As Object = GetType(MailManager.Form1).Assembly.GetType("MailManager.My.MySettings").GetProperty("Default").GetValue(Nothing)
         CallByName(settings, "FolderTousen", CallType.Let, "Inbox")
+        CallByName(settings, "FolderOubo2", CallType.Let, "当選")
         CallByName(settings, "Reload", CallType.Method)
         Dim third As Form = OpenForm()
-        Assert.Equal("当選", OnUi(Function() Control(Of ComboBox)(third, "Combo_ML_Folder3").Text))
+        Assert.Equal({"当選", "Inbox"}, OnUi(Function() {Control(Of ComboBox)(third, "Combo_ML_Folder3").Text, Control(Of ComboBox)(third, "Combo_ML_Folder2").Text}))
         CloseForm(third)
     End Sub
 
