@@ -12,6 +12,8 @@ dotnet build "$top/$program/src/$exe.vbproj" -nologo -v q
 dir="$top/$program/src/bin/Debug"
 user=$(id -un)
 mkdir -p "$dir/C:/Documents and Settings/$user/log"
+# Windows with the mail program always holds HKCU\Identities, empty until an identity is made.
+mkdir -p "$HOME/.mono/registry/CurrentUser/identities"
 if [ -n "${MAIL_IDENTITY:-}" ]; then
     id=$(echo "$MAIL_IDENTITY" | tr A-Z a-z)
     mkdir -p "$HOME/.mono/registry/CurrentUser/identities/$id"

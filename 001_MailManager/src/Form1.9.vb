@@ -274,6 +274,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
+        Dim Command As SQLiteCommand
         Dim DR As SQLiteDataReader
 
 
@@ -301,8 +302,7 @@ Partial Public Class Form1
 
             'チェックboxに☑がある件数が１件の時
             If Ct = 1 Then
-                ' Uses the form-level Connection and Command, so that connection must already be
-                ' open.
+                ' Uses the form-level Connection, so that connection must already be open.
                 id = DataGridView1.Item(1, idx).Value
 
                 If id > 0 Then
@@ -327,6 +327,7 @@ Partial Public Class Form1
                         Ct = Ct + 1
 
                     Loop
+                    DR.Close()
 
                     If Ct >= 1 Then       'レコードを抽出できたなら
                         ShowMailOubo(MaidID, Attachment, PresentName1, UseNum)

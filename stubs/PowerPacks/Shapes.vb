@@ -35,6 +35,14 @@ Namespace Microsoft.VisualBasic.PowerPacks
             Next
         End Sub
 
+        ' The form's automatic scaling moves and sizes the shapes with their container.
+        Protected Overrides Sub ScaleControl(ByVal factor As SizeF, ByVal specified As BoundsSpecified)
+            MyBase.ScaleControl(factor, specified)
+            For Each s As Shape In Shapes
+                s.Scale(factor)
+            Next
+        End Sub
+
         Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseClick(e)
             For Each s As Shape In Shapes
@@ -154,6 +162,11 @@ Namespace Microsoft.VisualBasic.PowerPacks
                 Return _bounds
             End Get
         End Property
+
+        Friend Sub Scale(ByVal factor As SizeF)
+            _bounds = Rectangle.Round(New RectangleF(_bounds.X * factor.Width, _bounds.Y * factor.Height, _bounds.Width * factor.Width, _bounds.Height * factor.Height))
+            Repaint()
+        End Sub
 
         Private Sub Repaint()
             If Parent IsNot Nothing Then Parent.Invalidate()

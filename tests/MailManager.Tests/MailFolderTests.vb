@@ -77,7 +77,7 @@ Public Class MailFolderTests
     End Sub
 
     <Fact>
-    Public Sub ApplicationAnswerShowsTheClosingTextOfTheTickedEntrysConfirmation()
+    Public Sub ApplicationAnswerShowsTheClosingTextOfTheTickedEntrysConfirmationAndTheListStillSavesComments()
         Dim form = MailManagerRun.Start()
         Const Closing As String = "本メールはお客様からお送りいただいた情報が、楽天市場のサーバに到達した"
         Dim confirmation = Encoded("【楽天市場】プレゼント応募ご確認", "ISO-2022-JP")
@@ -96,6 +96,19 @@ Public Class MailFolderTests
         Dim content = WaitFor(Function() FindForm("MailContent1"))
         Assert.Equal(Closing & "ことをお知らせするものです。A", OnUi(Function() content.Controls("TextBox1").Text))
         OnUi(Sub() content.Close())
+        ' Right after, with no new search, ending a 備考 edit saves it (M7).
+        Dim list = Control(Of DataGridView)(form, "DataGridView1")
+        OnUi(Sub()
+                 list.CurrentCell = ticked(1).Cells(5)
+                 list.BeginEdit(True)
+                 list.EditingControl.Text = "確認済み"
+                 list.EndEdit()
+             End Sub)
+        Using c As New SQLiteConnection(ConnectionString()), cmd As SQLiteCommand = c.CreateCommand()
+            c.Open()
+            cmd.CommandText = "SELECT BIKO FROM APPLY_DATA2 WHERE PRESENT_NAME = '応募賞品B'"
+            Assert.Equal("確認済み", cmd.ExecuteScalar())
+        End Using
     End Sub
 
     <Fact>

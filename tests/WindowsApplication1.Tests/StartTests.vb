@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -52,4 +53,30 @@ Public Class StartTests
         Dim log As String = OnUi(Function() Control(Of TextBox)(form, "LogDir").Text)
         Assert.Contains("Load Start", File.ReadAllText(log, Text.Encoding.GetEncoding("Shift_JIS")))
     End Sub
+
+    <Fact>
+    Public Sub ACopyPastTheOptionCountIsRefused()
+        ' Copies of the exe itself, as a user starts them, beside the tests' own window; the option count is 1.
+        Dim form = ProgramRun.Start()
+        Dim log As String = OnUi(Function() Control(Of TextBox)(form, "LogDir").Text)
+        Dim loads As Func(Of Integer) = Function() File.ReadAllText(log).Split({"Load Start"}, StringSplitOptions.None).Length
+        Dim before As Integer = loads()
+        Dim copies As New List(Of Process)
+        Try
+            copies.Add(Process.Start(New ProcessStartInfo("mono", "WindowsApplication1.exe") With {.UseShellExecute = False}))
+            WaitFor(Function() loads() > before, 60000)
+            copies.Add(Process.Start(New ProcessStartInfo("mono", "WindowsApplication1.exe") With {.UseShellExecute = False}))
+            ' The second copy either shows the refusal (its box is captioned ぐるぐる君) or loads and logs.
+            Assert.Equal("refused", WaitFor(Function() If(loads() > before + 1, "loaded", If(Windows().Contains("""ぐるぐる君"""), "refused", Nothing)), 60000))
+        Finally
+            copies.ForEach(Sub(p) p.Kill())
+        End Try
+    End Sub
+
+    ''' <summary>The names of the display's windows (xwininfo).</summary>
+    Private Function Windows() As String
+        Using x = Process.Start(New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return x.StandardOutput.ReadToEnd()
+        End Using
+    End Function
 End Class
