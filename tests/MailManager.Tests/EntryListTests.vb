@@ -4,6 +4,7 @@ Imports System.Text
 Imports System.Windows.Forms
 
 ''' <summary>The entry-list jobs (M2-M7, M14) through the running Form1, on rows each test lays in exa1.db.</summary>
+<Collection("Program")>
 Public Class EntryListTests
     Private Shared ReadOnly Db As String = MailManagerRun.ConnectionString()
     Private ReadOnly form As Form = MailManagerRun.Start()

@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>MailManager's hand-offs to the desktop (M12, M13), as the xdg-open stand-in records them.</summary>
+<Collection("Program")>
 Public Class HandOffTests
     <Fact>
     Public Sub ContactMailGoesToTheMailProgram()

@@ -5,6 +5,7 @@ Imports System.Threading
 Imports System.Windows.Forms
 
 ''' <summary>The mail-folder jobs: winning-notice search (M10), its body window (M11), the application answer (M9).</summary>
+<Collection("Program")>
 Public Class MailFolderTests
     Private Const Rakuten As String = "mail.travel.rakuten.co.jp"
     Private Shared ReadOnly Day As Date = #6/10/2024 10:00:00 AM#
@@ -70,6 +71,8 @@ Public Class MailFolderTests
                                                    Control(Of TabControl)(form, "TabControl1").SelectedIndex = 1
                                                End Sub)
                                       End Sub
+            ' t2 keeps "検索中です…" from an earlier search: cleared, it tells that this search has begun.
+            OnUi(Sub() Control(Of TextBox)(form, "t2").Text = "")
             Assert.Equal("該当がありませんでした", Search(form, "当選", "300", "全メールアドレス", Day, clickStop).Last())
         Next
         Assert.Empty(Search(form, "当選", "300", "全メールアドレス", Day).Skip(1))

@@ -2,6 +2,7 @@ Imports System.Data.SQLite
 Imports System.Windows.Forms
 
 ''' <summary>M8: newsletter subscribe / unsubscribe of the ticked rows through the WebBrowser1 form on the site stand-in.</summary>
+<Collection("Program")>
 Public Class NewsletterTests
     Implements IDisposable
     Private Shared seeded As Boolean

@@ -35,6 +35,7 @@ Public Module MailManagerRun
     End Function
 End Module
 
+<Collection("Program")>
 Public Class StartTests
     <Fact>
     Public Sub StartListsMailFoldersAndAddresses()

@@ -101,4 +101,30 @@ Public Module UiHost
             End Try
         Loop
     End Function
+
+    ''' <summary>
+    ''' Ends the program as Application.Exit does and waits for its thread. A program thread still running
+    ''' when the runner exits is aborted by Mono; an abort that lands in a window's handler reaches the
+    ''' program's ThreadException handler, whose message box then keeps the runner from ever exiting.
+    ''' </summary>
+    Public Sub CloseProgram()
+        If MainForm Is Nothing Then Return
+        Post(Sub() Application.Exit())
+        If Not uiThread.Join(20000) Then AnswerAll()
+        uiThread.Join(20000)
+    End Sub
 End Module
+
+''' <summary>Every test class of an assembly is in this collection, so the program they share is ended after the last.</summary>
+<CollectionDefinition("Program")>
+Public Class ProgramCollection
+    Implements ICollectionFixture(Of ProgramEnd)
+End Class
+
+Public Class ProgramEnd
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseProgram()
+    End Sub
+End Class

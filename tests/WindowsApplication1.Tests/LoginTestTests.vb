@@ -1,6 +1,7 @@
 Imports System.Windows.Forms
 
 ''' <summary>W4: the login test logs out and in on the site stand-in through the program's WebBrowser form.</summary>
+<Collection("Program")>
 Public Class LoginTestTests
     Private Function LoginTest(ByVal form As Form, ByVal password As String) As String
         OnUi(Sub()

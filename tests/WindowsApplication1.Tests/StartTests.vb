@@ -36,6 +36,7 @@ Public Module ProgramRun
     End Function
 End Module
 
+<Collection("Program")>
 Public Class StartTests
     <Fact>
     Public Sub StartColoursLampsFillsCombosAndIds()

@@ -4,6 +4,7 @@ Imports System.Text
 Imports System.Windows.Forms
 
 ''' <summary>WindowsApplication1's own window jobs (W2, W3, W5-W17), run from the running Form1.</summary>
+<Collection("Program")>
 Public Class WindowJobsTests
     Private ReadOnly form As Form = ProgramRun.Start()
 
