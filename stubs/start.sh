@@ -19,7 +19,7 @@ if [ -n "${MAIL_IDENTITY:-}" ]; then
     mkdir -p "$HOME/.mono/registry/CurrentUser/identities/$id"
     folder="$dir/C:/Documents and Settings/$user/Local Settings/Application Data/Identities/$id/Microsoft/Outlook Express"
     mkdir -p "$folder"
-    # Outlook Express always keeps an Inbox; the program's folder list fails on a folder with no .dbx.
+    # Outlook Express always keeps an Inbox.
     ls "$folder"/*.dbx > /dev/null 2>&1 || : > "$folder/Inbox.dbx"
     # Mono maps backslashes when it opens a file but not in Directory.Exists: a link of the literal name.
     ln -sfn "$folder" "$dir/C:\\Documents and Settings\\$user\\Local Settings\\Application Data\\Identities\\$id\\Microsoft\\Outlook Express\\"

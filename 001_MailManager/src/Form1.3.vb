@@ -4,7 +4,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Returns the trimmed text after ItemToGet up to the next line break, or "" when ItemToGet is
     ''' absent. When no line break follows, the rest of the text is taken only if it is at most 50
-    ''' characters long.
+    ''' characters long, else "" is returned.
     ''' </summary>
     Private Function GetPointData(ByVal ItemToGet As String, ByRef MailBody As String)
         Dim StartAdr As Integer, EndAdr As Integer
@@ -15,10 +15,10 @@ Partial Public Class Form1
             EndAdr = InStr(StartAdr + 1, MailBody, vbNewLine)
             If EndAdr <= 0 Then
                 If Len(MailBody) - StartAdr <= 50 Then
-                    EndAdr = Len(MailBody)
+                    EndAdr = Len(MailBody) + 1
                 End If
             End If
-            DataToRet = Trim(Mid(MailBody, StartAdr + ItemToGet.Length, EndAdr - (StartAdr + ItemToGet.Length)))
+            If EndAdr > 0 Then DataToRet = Trim(Mid(MailBody, StartAdr + ItemToGet.Length, EndAdr - (StartAdr + ItemToGet.Length)))
         Else
 
         End If
@@ -33,7 +33,7 @@ Partial Public Class Form1
         StartAdr = InStr(1, MailBody, ItemToGet)
         If StartAdr > 0 Then
             EndAdr = InStr(StartAdr + 1, MailBody, ItemToGet2)
-            DataToRet = Trim(Mid(MailBody, StartAdr + ItemToGet.Length, EndAdr - (StartAdr + ItemToGet.Length)))
+            If EndAdr > 0 Then DataToRet = Trim(Mid(MailBody, StartAdr + ItemToGet.Length, EndAdr - (StartAdr + ItemToGet.Length)))
         Else
 
         End If
@@ -78,9 +78,9 @@ Partial Public Class Form1
                 TodayStr = Mid(MailMsg, StartAdr + 6, EndAdr - (StartAdr + 6))
                 StrSep = TodayStr.Split(" "c)
                 TodayStr = ""
-                ' Only the first five space-separated fields are kept, so anything after them,
-                ' such as a trailing zone comment, is dropped before parsing.
-                For i = 0 To 4
+                ' Only the first five space-separated fields (or all, if fewer) are kept, so anything
+                ' after them, such as a trailing zone comment, is dropped before parsing.
+                For i = 0 To Math.Min(4, UBound(StrSep))
                     TodayStr = TodayStr & " " & StrSep(i)
                 Next i
                 TodayStr = GetDecode(TodayStr)

@@ -105,7 +105,7 @@ Partial Public Class Form1
             If SearchComplete = 1 Then
                 ' A match only counts when the value after the address is 512, in addition to the
                 ' marker.
-                If GetVal(1, FileNum, CurrentAdr + 4, tmpByte, 4, FileSize) = 512 Then SentoNot10 = 1
+                If GetVal(1, FileNum, CurrentAdr + 4, tmpByte, 4, FileSize) = 512 Then SentoNot10 = 1 Else SentoNot10 = 0
             End If
 
             ii = 0
@@ -117,7 +117,9 @@ Partial Public Class Form1
             If SearchComplete = 1 Then
                 If tmpByte(0) = 82 And tmpByte(1) = 101 And tmpByte(2) = 116 And tmpByte(3) = 117 And tmpByte(4) = 114 And tmpByte(5) = 110 And tmpByte(6) = 45 And tmpByte(7) = 80 And tmpByte(8) = 97 And tmpByte(9) = 116 And tmpByte(10) = 104 And tmpByte(11) = 58 Then
                     TrimOk = 1
+                    If SentoNot10 = 0 Then CurrentAdr = CurrentAdr + 4
                 Else
+                    TrimOk = 0
                     CurrentAdr = CurrentAdr + 4
                 End If
             Else
@@ -127,7 +129,7 @@ Partial Public Class Form1
         Loop
 
 FileClose1:
-        ' A marker match without the 512 value is only logged here.
+        ' A marker match without the 512 value is passed over; only the last one is logged here.
         If SearchComplete = 1 And TrimOk = 1 And Not SentoNot10 = 1 Then Debug.Print("bad")
 
         Return CurrentAdr
@@ -460,12 +462,6 @@ BreakHere:
                     ' characters and fails a limit of 300.
                     MailBody = MailBody & "…"
                     TestFlag = 1
-                    ' The search for the next record begins 12 bytes past the previous start
-                    ' address.
-                    CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
-                    MsgStartAdr = CurrentAdr
-                    If CurrentAdr = 0 Or CurrentAdr > FileSize - 256 Then QuitExcecute = True
-                    Tempcnt = CurrentAdr
                     i = i + 1
 
                     ' A message with no arrival date is never listed.
@@ -484,6 +480,13 @@ BreakHere:
                     End If
                 Catch ex As Exception
                     Debug.Print(ex.Message)
+                Finally
+                    ' The search for the next record begins 12 bytes past the previous start
+                    ' address, also after a message that could not be read.
+                    CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
+                    MsgStartAdr = CurrentAdr
+                    If CurrentAdr = 0 Or CurrentAdr > FileSize - 256 Then QuitExcecute = True
+                    Tempcnt = CurrentAdr
                 End Try
             Loop
 
@@ -670,6 +673,8 @@ TheLast:
             ' Here TestFlag is set only on a product match.
             If TestFlag = 0 Then MsgBox("該当メールはありませんでした")
         Catch ex As Exception
+            FileClose(FileNum)
+            File.Delete(System.AppDomain.CurrentDomain.BaseDirectory & Combo_ML_Folder3.Text & ".dbx")
             MsgBox("エラーが発生しました")
         End Try
 

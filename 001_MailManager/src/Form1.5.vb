@@ -65,6 +65,7 @@ Partial Public Class Form1
             ' matched row.
             UketukeNo = ResultSet.Item(1).ToString
         Loop
+        ResultSet.Close()
         If Ct >= 1 Then
 
             ' This is a substring test. It succeeds when TousenNo appears anywhere in UketukeNo.
@@ -81,6 +82,7 @@ Partial Public Class Form1
                 UpdateResult = "受付NOなし"
             End If
 
+            Command.Dispose()
             Command = Connection.CreateCommand
             ' The UPDATE reuses the same Where, so every row the SELECT matched gets the same
             ' result.
@@ -97,8 +99,10 @@ Partial Public Class Form1
             SetDataForInsert(PresentName, Command)
             SetDataForInsert(Len(PresentName), Command)
             SetDataForInsert(PresentName, Command)
-            SetDataForInsert(OuboKikanFrom, Command)
-            SetDataForInsert(OuboKikanTo, Command)
+            If OuboKikanFrom <> "" And OuboKikanTo <> "" Then
+                SetDataForInsert(OuboKikanFrom, Command)
+                SetDataForInsert(OuboKikanTo, Command)
+            End If
             RowsUpdated = Command.ExecuteNonQuery
             Debug.Print(RowsUpdated)
 
@@ -172,7 +176,7 @@ Partial Public Class Form1
             If objElement.GetAttribute("Type") = "text" Or objElement.GetAttribute("Type") = "TEXT" Then
                 Debug.Print(MailAddress)
                 If StrConv(objElement.Name, VbStrConv.Uppercase) = "EMAIL" Then
-                    objElement.innertext = MailAddress
+                    objElement.SetAttribute("value", MailAddress)
                 End If
 
             End If
@@ -198,7 +202,7 @@ Partial Public Class Form1
 
         WasteTime(3)     'no reason
         ' The page texts are checked in order and the first match wins. If none matches, nReturn
-        ' stays 0, the same as a completed unsubscribe.
+        ' is 3, which is neither a completed unsubscribe nor a known failure.
         If GetTRInfo2(objIE, "配信停止の手続きが完了しました。") >= 1 Then
 
             nReturn = 0
@@ -208,6 +212,8 @@ Partial Public Class Form1
         ElseIf GetTRInfo2(objIE, "ページが表示できません") >= 1 Then
 
             nReturn = 2
+        Else
+            nReturn = 3
         End If
 
         Return nReturn
@@ -292,13 +298,15 @@ Partial Public Class Form1
         tsTimeElapsed = System.DateTime.Now() - dtStart
 
         ' A timeout on the ID and password page is raised as an exception instead of being
-        ' returned. After this point the function returns 0, or 1 when the wait after the click
-        ' fails.
+        ' returned. After this point the function returns 0, or 1 when the next-step link does not
+        ' appear or the wait after the click fails.
         If ReturnVal = 1 Then
             sStatus = "タイムアウト ID,PW入力画面"
             Throw New System.ApplicationException(sStatus)
         End If
 
+        ' The next-step link is waited for in the same way, up to about 60 seconds.
+        dtStart = System.DateTime.Now()
         Do While (IDInputPageEncounteredErr = True)
 
             For Each objElements In objIE.Document.GetElementsByTagName("A")
@@ -336,6 +344,12 @@ Partial Public Class Form1
                     ReturnVal = 1
                 End If
                 WasteTime(2) 'no reason
+                Exit Do
+            End If
+            WasteTime(2) 'no reason
+            tsTimeElapsed = System.DateTime.Now() - dtStart
+            If tsTimeElapsed.TotalSeconds > 60 Then
+                ReturnVal = 1
                 Exit Do
             End If
 

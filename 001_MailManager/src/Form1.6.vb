@@ -116,14 +116,14 @@ Partial Public Class Form1
     End Function
     ''' <summary>
     ''' Polls every 10 ms, pumping messages, until hehe1 becomes 888 or WaitTime seconds pass. It
-    ''' returns False only on timeout. It then resets hehe1 to 0 so the next call waits for a fresh
-    ''' signal rather than a stale one.
+    ''' returns False only on timeout, and throws when the browser window has been closed. It then
+    ''' resets hehe1 to 0 so the next call waits for a fresh signal rather than a stale one.
     ''' </summary>
     Private Function WaitLoop(ByRef objIE As Object, ByVal WaitTime As Single)
         Dim StartTime As Date = Date.Now()
         Dim blnWL As Boolean
         blnWL = True
-        Do While hehe1 <> 888
+        Do While hehe1 <> 888 And Not objIE.IsDisposed
 
             Application.DoEvents()
             System.Threading.Thread.Sleep(10)
@@ -132,6 +132,7 @@ Partial Public Class Form1
                 Exit Do
             End If
         Loop
+        If objIE.IsDisposed Then Throw New ApplicationException("メルマガ画面が閉じられました")
         Dim Timer As TimeSpan = Date.Now() - StartTime
         System.Threading.Thread.Sleep(1000)
         hehe1 = 0
@@ -202,7 +203,7 @@ Partial Public Class Form1
             MsgBox("キーワードに受付出来ない記号があります(' ? & = % )")
             Btn_Search.Visible = True
 
-        ElseIf KeyWord.Text.Length >= 40 Then
+        ElseIf KeyWord.Text.Length > 40 Then
             MsgBox("キーワードは40文字以内でお願いいたします")
             Btn_Search.Visible = True
 

@@ -93,12 +93,15 @@ Partial Public Class Form1
         ' &H80000001 is HKEY_CURRENT_USER, so only the current user's identities are enumerated.
         objReg.EnumKey(&H80000001, SysMgm, AccountKey)
 
-        ' The last non-empty identity key wins when more than one exists.
-        For Each d In AccountKey
-            If d <> "" Then
-                MailFolderName = d
-            End If
-        Next
+        ' The last non-empty identity key wins when more than one exists. Without the Identities
+        ' key AccountKey stays empty and the mail folder is not found.
+        If AccountKey IsNot Nothing Then
+            For Each d In AccountKey
+                If d <> "" Then
+                    MailFolderName = d
+                End If
+            Next
+        End If
 
         Dim OEFolder = "C:\Documents and Settings\" & fl.UserName & "\Local Settings\Application Data\Identities\" & MailFolderName & "\Microsoft\Outlook Express\"
 
@@ -132,7 +135,7 @@ Partial Public Class Form1
 
                             Debug.Print("filename=" & file.name)
                             ' FolderArry starts with 101 empty slots and is cut to the files
-                            ' found. If no file qualifies, all 101 empty slots reach the combo.
+                            ' found. If no file qualifies, it is emptied below.
                             ReDim Preserve FolderArry(CntNonExcept)
                             FolderArry(CntNonExcept) = Strings.Left(file.name, InStr(file.name, ".dbx") - 1)
                             CntNonExcept = CntNonExcept + 1
@@ -143,6 +146,7 @@ Partial Public Class Form1
             Next
 
             Debug.Print(MailFolderName)
+            If CntNonExcept = 0 Then ReDim FolderArry(-1) : SelectedIndexNum = -1
 
             ' SelectedIndex goes after DataSource, because binding a new source resets the
             ' selection.
@@ -485,7 +489,10 @@ Partial Public Class Form1
 
         Catch ex As Exception
 
-            ' Nothing is logged for a failed scan.
+            ' Nothing is logged for a failed scan; the log, the database and the folder copy are closed.
+            If stwFileStream IsNot Nothing Then stwFileStream.Close()
+            ConConc.Close()
+            FileClose(d)
             MsgBox("エラーが発生しました")
             Rect_DateTimePicker1.Visible = True
             Rect_DateTimePicker2.Visible = True

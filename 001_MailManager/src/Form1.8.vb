@@ -92,6 +92,7 @@ Partial Public Class Form1
                                     ' it are not processed.
                                     If HotelId = "" Or Url1 = "" Then
                                         MsgBox("ショップURLかメールアドレスが登録されていません")
+                                        ErrMessage = "fail"
                                         GoTo ML_OnOff_Exit
                                     End If
                                     'フォームのテキストを更新
@@ -143,8 +144,8 @@ Partial Public Class Form1
                                         End If
 
 
-                                        ' A non-zero result only prints "fail" and moves on to the
-                                        ' next row. Opt is still advanced.
+                                        ' A non-zero result prints "fail", marks the run failed and
+                                        ' moves on to the next row. Opt is still advanced.
                                         If KensakuResult = 0 Then
 
                                             'メルマガ申し込み/解除処理
@@ -176,6 +177,7 @@ Partial Public Class Form1
                                             Kensu.Text = "対象件数：" + CStr(DataGridView1.RowCount) + " 件"
                                         Else
                                             Debug.Print("fail")
+                                            ErrMessage = "fail"
                                         End If
 
 
@@ -184,18 +186,19 @@ Partial Public Class Form1
                                 End If
                             Catch ex As System.Exception
                                 ' Only a closed newsletter window, a timeout or a login error ends
-                                ' the run. Any other error on one row is swallowed and the loop
-                                ' goes on with the next row.
+                                ' the run. Any other error on one row marks the run failed and the
+                                ' loop goes on with the next row.
                                 If ex.Message = "メルマガ画面が閉じられました" Or _
                                 InStr(ex.Message, "タイムアウト") > 0 Or _
                                 ex.Message = "ユーザID・パスワードに誤りがあるか、登録されていません。" _
                                 Then
                                     Throw New System.Exception(ex.Message)
                                 End If
+                                ErrMessage = "fail"
                             End Try
                         Next
-' Reached after the last row, or by GoTo when a row has no URL or ID or a subscription fails. Only
-' the failure path sets ErrMessage, so only that path shows the failure message.
+' Reached after the last row, or by GoTo when a row has no URL or ID or a subscription fails. A
+' failed row sets ErrMessage, and then the failure message is shown.
 ML_OnOff_Exit:
                         If ErrMessage = "fail" Then
                             MsgBox("メルマガ登録/解除に失敗しました")
@@ -383,6 +386,7 @@ ML_OnOff_Exit:
         Dim encSjis As System.Text.Encoding
         Dim s As String
         Dim i As Integer
+        Dim sw As StreamWriter = Nothing
 
         Try
 
@@ -421,7 +425,7 @@ ML_OnOff_Exit:
                 encSjis = System.Text.Encoding.GetEncoding("Shift_JIS")
 
                 'ファイル名を指定してStreamWriterオブジェクトを生成
-                Dim sw As StreamWriter = New StreamWriter(FileName, False, encSjis)
+                sw = New StreamWriter(FileName, False, encSjis)
 
                 'Shift JISで書き込む。デフォルトのエンコーディングは、UTF-8
 
@@ -494,6 +498,7 @@ ML_OnOff_Exit:
             End If
 
         Catch ex As Exception
+            If sw IsNot Nothing Then sw.Close()
             MsgBox("エラー")
         End Try
 

@@ -161,11 +161,13 @@ Partial Public Class Form1
             Connection.Close()
             writer.Close()
         Catch
-            ' Any failure outside the per-row Try ends the whole run, and no message is shown.
+            ' Any failure outside the per-row Try ends the whole run with the error message.
             Debug.Print("aaa")
             If Connection.State <> ConnectionState.Closed Then
                 Connection.Close()
             End If
+            If writer IsNot Nothing Then writer.Close()
+            MsgBox("エラーが発生しました")
         End Try
 
     End Sub
@@ -456,6 +458,7 @@ Partial Public Class Form1
             FileOpen = CheckFileUsing(LogDir.Text)
             If FileOpen Then
                 MessageBox.Show("記録用ファイルが開かれています。閉じて下さい。")
+                Connection.Close()
                 Exit Sub
             End If
 

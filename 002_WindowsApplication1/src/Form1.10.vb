@@ -330,16 +330,17 @@ Partial Public Class Form1
         Button5.Enabled = False
 
         Try
-            ' Exceptions are swallowed here; the Finally block re-enables all four buttons whether
-            ' or not the test succeeds.
+            ' A failure is shown; the Finally block re-enables the buttons whether or not the test
+            ' succeeds, the test-mail button only while SendMail is checked.
             ChkLogInOkMain(Lbl_LoginChk1, IdInfo2.Text, PwInfo.Text)
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "ぐるぐる君")
         Finally
             StartBtn.Enabled = True
             Bt_Login_Test1.Enabled = True
             StopBtn.Enabled = True
-            Button5.Enabled = True
+            Button5.Enabled = SendMail.Checked
         End Try
 
     End Sub

@@ -129,6 +129,8 @@ Partial Public Class Form1
             cc += 1
 
         End While
+        sqlite_datareader.Close()
+        sqlite_command.Dispose()
 
         If cc > 0 Then
             rc = 1
@@ -226,7 +228,7 @@ Partial Public Class Form1
 
             ' The upper bound keeps ii + 2 inside the array; the last index checked is
             ' bytes.Length - 3.
-            For ii = 1 To bytes.Length - 3
+            For ii = 0 To bytes.Length - 3
 
                 If bytes(ii) = &HE3 And bytes(ii + 1) = &H80 And bytes(ii + 2) = &H9C Then
                     bytes(ii) = &HEF

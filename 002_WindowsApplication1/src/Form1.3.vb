@@ -247,8 +247,7 @@ Partial Public Class Form1
 
 
         ' Second stage: find the anchor whose inner markup starts with the next-step image tag and
-        ' click it. This loop has no time check of its own, so it keeps scanning until such a link
-        ' appears.
+        ' click it. If no such link appears within the 60-second budget, 1 is returned.
         Do While True
 
             For Each deliveryform6 In objIE.Document.GetElementsByTagName("A")
@@ -289,9 +288,14 @@ Partial Public Class Form1
                 Call WasteTime(2)
                 Exit Do
             Else
-                ' The link was not found; the log line is written and the loop scans the page
-                ' again at once.
+                ' The link was not found; the log line is written and the page is scanned again
+                ' after a pause, within the same 60-second budget.
                 Call Logger("Id, Pw遷移空振り　タイムアウト2")
+                Call WasteTime(2)
+                If (Date.Now - processTime).TotalSeconds > 60 Then
+                    SetResult = 1
+                    Exit Do
+                End If
             End If
         Loop
 

@@ -101,6 +101,7 @@ Partial Public Class Form1
             NtpData(0) = 11
 
             SocketNtp.Send(NtpData)
+            SocketNtp.ReceiveTimeout = 5000
             Dim decr As Integer = SocketNtp.Receive(RecvData)
 
             SocketNtp.Close()
@@ -122,6 +123,7 @@ Partial Public Class Form1
             Return my_datetime
 
         Catch e As System.Exception
+            If SocketNtp IsNot Nothing Then SocketNtp.Close()
             NetEnv.FillColor = Color.Black
             NetEnv.FillGradientColor = Color.Black
             Throw New ItemChkException("NTP時刻取得エラー")
@@ -318,7 +320,7 @@ Partial Public Class Form1
         file = CreateObject("Scripting.FileSystemObject")
         '文字列が返る
         strVer = file.GetFileVersion(result)
-        MajorVer = Strings.Left(strVer, 1)
+        MajorVer = Strings.Left(strVer, InStr(strVer & ".", ".") - 1)
 
         If MajorVer.Equals("7") Or MajorVer.Equals("8") Then
             Logger(" IEバージョン:OK 使用バージョン:" & MajorVer)

@@ -268,6 +268,7 @@ Partial Public Class Form1
                 ' page has no forms, the search is not resubmitted.
                 If StrConv(ObjTag2.GetAttribute("Type"), VbStrConv.Uppercase) = "IMAGE" And ObjTag2.GetAttribute("alt") = "再検索" Then
                     ObjTag2.InvokeMember("click")
+                    n = objIE.Document.Forms.Count
                     Exit For
                 End If
             Next

@@ -307,9 +307,8 @@ Partial Public Class Form1
 
         Loop While True
 
-        ' Elapsed time is checked again here, so a page recognised only after 60 seconds still
-        ' throws, even if the submit was already clicked.
-        If MiscFound = 1 Or (Now - PFStartDate).TotalSeconds > 60 Then
+        ' Only a pass that timed out throws; a submit clicked just after 60 seconds counts.
+        If MiscFound = 1 Then
             Throw New System.ApplicationException("タイムアウト 応募画面２")
         End If
 

@@ -80,6 +80,7 @@ Partial Public Class Form1
                 thres = icountTo - iStartTo + 1
                 nA = 0
                 nB = 0
+                iCt = 0
                 ' Counts the clickable hotel blocks. The page is processed only when this count
                 ' equals thres; otherwise it is treated as still loading.
                 For Each elem As Object In objIE.Document.GetElementsByTagName("DIV")

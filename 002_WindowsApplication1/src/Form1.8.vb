@@ -307,6 +307,7 @@ Partial Public Class Form1
                 If StartPage.Text = "" And Kensu.Text = "" And LimitHour.Text = "" Then
                     Logger("開始ページを指定してください")
                     MsgBox("開始ページを指定してください", MsgBoxStyle.OkOnly, "ぐるぐる君")
+                    goAnyway = False
                     Exit Sub
                 End If
 
@@ -633,7 +634,7 @@ Partial Public Class Form1
 
                     Catch ex As Exception
                         CntFailure = CntFailure + 1
-                        If ex.Message = "懸賞応募画面が閉じられました" Or InStr(ex.Message, "タイムアウト") > 0 Then
+                        If ex.Message = "懸賞応募画面が閉じられました" Or InStr(ex.Message, "タイムアウト") > 0 Or ex.Message = FailureMsg Then
                             ' Rethrown as a plain Exception, so the generic Catch shows it while
                             ' goAnyway stays True and the summary is still produced.
                             Throw New Exception(ex.Message)
@@ -665,6 +666,7 @@ Partial Public Class Form1
                 ' on the summary and unlocks the controls.
                 Timer2.Enabled = False
                 StopOn.Visible = False
+                Cn.Close()
                 CloseFlg.Text = "1"
                 WebBrowser.Close()
                 ' A search that matched nothing counts as a normal finish, so it still gets a

@@ -200,9 +200,8 @@ Partial Public Class Form1
             If TimeOutFg = True Then
 
                 WasteTime(2)
-                SetDataToFormTravel(WebBrowser1, Id, Pw)
-
-                If ChkLogInOk(WebBrowser1) Then
+                ' A login page whose next-step link never came (1) is no login either.
+                If SetDataToFormTravel(WebBrowser1, Id, Pw) = 0 And ChkLogInOk(WebBrowser1) Then
                     OkNg.Text = "OK"
                     OkNg.ForeColor = Color.Black
                     Msg = "ログインできるIDです " & IdInfo2.Text
@@ -334,11 +333,12 @@ Partial Public Class Form1
                 mMessage = Nothing
                 msession.SignOff()
             Catch ex As Exception
-
+                msession.SignOff()
+                MsgBox("エラー", MsgBoxStyle.OkOnly, "ぐるぐる君")
             End Try
 
         Catch er As Exception
-
+            MsgBox("エラー", MsgBoxStyle.OkOnly, "ぐるぐる君")
         End Try
 
     End Sub

@@ -146,7 +146,7 @@ Public Class EntryListTests
             SetFilters("KeyWord", "a" & sign)
             Assert.Equal("キーワードに受付出来ない記号があります(' ? & = % )", Search())
         Next
-        SetFilters("KeyWord", New String("x"c, 40))
+        SetFilters("KeyWord", New String("x"c, 41))
         Assert.Equal("キーワードは40文字以内でお願いいたします", Search())
         SetFilters("KeyWord", New String("x"c, 39))
         Assert.Equal("", Search())

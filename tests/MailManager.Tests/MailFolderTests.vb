@@ -9,6 +9,7 @@ Imports System.Windows.Forms
 Public Class MailFolderTests
     Private Const Rakuten As String = "mail.travel.rakuten.co.jp"
     Private Shared ReadOnly Day As Date = #6/10/2024 10:00:00 AM#
+    Private Const Closing As String = "本メールはお客様からお送りいただいた情報が、楽天市場のサーバに到達した"
 
     <Fact>
     Public Sub WinningNoticeSearchListsMatchingMailsAndShowsABody()
@@ -57,6 +58,21 @@ Public Class MailFolderTests
     End Sub
 
     <Fact>
+    Public Sub WinningNoticeSearchPassesOverABlockOfAnotherSizeAndAnUnreadableDate()
+        Dim form = MailManagerRun.Start()
+        Dim first = Mail(Rakuten, "taro@example.jp", Day, "First", "x")
+        WriteDbx(Folder("当選"), first, Mail(Rakuten, "taro@example.jp", Day, "Other size", "x"),
+                 Mail(Rakuten, "taro@example.jp", Day, "Bad date", "x").Replace("Date: ", "Date: unknown" & vbCrLf & "X-Date: "),
+                 Mail(Rakuten, "taro@example.jp", Day, "Last", "x"))
+        ' The second mail's head gives a block size other than 512.
+        Dim bytes As Byte() = File.ReadAllBytes(Folder("当選"))
+        BitConverter.GetBytes(511).CopyTo(bytes, &HEAD4 + 528 * ((Jis.GetBytes(first).Length + 511) \ 512) + 4)
+        File.WriteAllBytes(Folder("当選"), bytes)
+        Assert.Single(Search(form, "当選", "300", "全メールアドレス", Day))
+        Assert.Equal({"First|2024-06-10 10:00:00|x…|taro@example.jp", "Last|2024-06-10 10:00:00|x…|taro@example.jp"}, Rows(form))
+    End Sub
+
+    <Fact>
     Public Sub StopEndsWinningNoticeSearch()
         Dim form = MailManagerRun.Start()
         Dim mails = Enumerable.Repeat(Mail("mail.example.com", "taro@example.jp", Day, "Other", "x"), 300).ToList()
@@ -82,7 +98,6 @@ Public Class MailFolderTests
     <Fact>
     Public Sub ApplicationAnswerShowsTheClosingTextOfTheTickedEntrysConfirmationAndTheListStillSavesComments()
         Dim form = MailManagerRun.Start()
-        Const Closing As String = "本メールはお客様からお送りいただいた情報が、楽天市場のサーバに到達した"
         Dim confirmation = Encoded("【楽天市場】プレゼント応募ご確認", "ISO-2022-JP")
         WriteDbx(Folder("Inbox"),
                  Mail(Rakuten, "taro@example.jp", Day, confirmation, "[商品名] 応募賞品A" & vbCrLf & Closing & "ことをお知らせするものです。A"),
@@ -112,6 +127,25 @@ Public Class MailFolderTests
             cmd.CommandText = "SELECT BIKO FROM APPLY_DATA2 WHERE PRESENT_NAME = '応募賞品B'"
             Assert.Equal("確認済み", cmd.ExecuteScalar())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ApplicationAnswerReadsAProductNameThatEndsTheMail()
+        Dim form = MailManagerRun.Start()
+        Dim ticked = Entries(form)
+        OnUi(Sub()
+                 Control(Of ComboBox)(form, "Combo_ML_Folder2").SelectedItem = "Inbox"
+                 ticked(0).Cells(0).Value = True
+             End Sub)
+        ' No line break after the name: read whole, and past 50 characters read as empty, with no error box.
+        For Each last In {"[商品名] 応募賞品A", "[商品名] 応募賞品A " & New String("x"c, 60)}
+            Dim body As String = Closing & "ことをお知らせするものです。" & vbCrLf & last
+            WriteDbx(Folder("Inbox"), Mail(Rakuten, "taro@example.jp", Day, Encoded("【楽天市場】プレゼント応募ご確認", "ISO-2022-JP"), body))
+            Assert.Empty(Run(Control(Of Button)(form, "Button6")))
+            Dim content = WaitFor(Function() FindForm("MailContent1"))
+            Assert.Equal(body, OnUi(Function() content.Controls("TextBox1").Text))
+            OnUi(Sub() content.Close())
+        Next
     End Sub
 
     <Fact>

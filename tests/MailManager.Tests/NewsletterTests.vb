@@ -4,7 +4,6 @@ Imports System.Windows.Forms
 ''' <summary>M8: newsletter subscribe / unsubscribe of the ticked rows through the WebBrowser1 form on the site stand-in.</summary>
 <Collection("Program")>
 Public Class NewsletterTests
-    Implements IDisposable
     Private Shared seeded As Boolean
     Private ReadOnly form As Form = MailManagerRun.Start()
     Private ReadOnly grid As DataGridView = Control(Of DataGridView)(form, "DataGridView1")
@@ -18,20 +17,6 @@ Public Class NewsletterTests
                 Execute(c, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP, SHOP_URL, ML_STATUS) VALUES (?, ?, ?, 'OFF')", row(0), row(1), "http://travel.rakuten.co.jp/HOTEL/" & row(2) & "/" & row(2) & ".html")
             Next
         End Using
-    End Sub
-
-    ''' <summary>
-    ''' The run leaves the browser form hidden. Mono closes it when the test process ends, where the throw
-    ''' of its control's Disposed handler ("メルマガ画面が閉じられました") ends the process with 1; so it
-    ''' is closed here with that handler detached (the next run gets a new form).
-    ''' </summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        OnUi(Sub()
-                 Dim browser As Form = FindForm("WebBrowser1")
-                 If browser Is Nothing Then Return
-                 browser.GetType().GetProperty("WebBrowser2", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).SetValue(browser, Nothing)
-                 browser.Close()
-             End Sub)
     End Sub
 
     ''' <summary>Searches the hotel names holding the keyword and ticks the given rows.</summary>
@@ -50,12 +35,13 @@ Public Class NewsletterTests
              End Sub)
     End Sub
 
-    ''' <summary>Clicks the button, confirms both questions and enters the password (if asked); returns the message that ends the run.</summary>
-    Private Function Run(ByVal button As String, ByVal password As String, Optional ByVal timeoutMs As Integer = 20000) As String
+    ''' <summary>Clicks the button, confirms both questions and enters the password (if asked), then runs whileRunning; returns the message that ends the run.</summary>
+    Private Function Run(ByVal button As String, ByVal password As String, Optional ByVal timeoutMs As Integer = 20000, Optional ByVal whileRunning As Action = Nothing) As String
         Post(Sub() Control(Of Button)(form, button).PerformClick())
         Answer(DialogResult.Yes)
         Answer(DialogResult.Yes)
         If password IsNot Nothing Then AnswerInput(password)
+        If whileRunning IsNot Nothing Then whileRunning()
         Dim message As String = Answer(timeoutMs:=timeoutMs)
         WaitFor(Function() OnUi(Function() Control(Of Button)(form, button).Enabled)) ' the click handler has ended
         Return message
@@ -97,7 +83,7 @@ Public Class NewsletterTests
     End Sub
 
     <Fact>
-    Public Sub RefusesTwoIdsALongPasswordAndAWrongPassword()
+    Public Sub RefusesTwoIdsALongPasswordAndAWrongPasswordAndTellsAClosedWindowOrAFailedRow()
         Search("宿", 0)
         Assert.Equal(3, OnUi(Function() grid.RowCount))
         Assert.Equal("一覧内に２つ以上の楽天ID(メールアドレス)がある場合は登録/解除できません", Run("Button_ML_Active", Nothing))
@@ -109,5 +95,26 @@ Public Class NewsletterTests
         Assert.Equal("ユーザID・パスワードに誤りがあるか、登録されていません。", Run("Button_ML_Cancel", "wrong-pass", 120000))
         Assert.Equal(before, Saved())
         Assert.Equal(records, SiteRun.Records().Length)
+
+        ' Closing the newsletter window ends the run with its message.
+        Dim closeWindow As Action = Sub()
+                                        WaitFor(Function() OnUi(Function() If(FindForm("WebBrowser1")?.Visible, False)))
+                                        Post(Sub() FindForm("WebBrowser1").Close())
+                                    End Sub
+        Assert.Equal("メルマガ画面が閉じられました", Run("Button_ML_Active", SiteRun.Password, 60000, closeWindow))
+        Assert.Equal(before, Saved())
+
+        ' A login page without its next-step link fails the row after a minute's wait.
+        Assert.Equal("メルマガ登録/解除に失敗しました", Run("Button_ML_Active", SiteRun.Password, 150000, Sub() DropNextStepLink("WebBrowser1", "WebBrowser2")))
+        Assert.Equal(before, Saved())
+
+        ' A ticked row with no shop URL (NULL) fails the run.
+        Using c As New SQLiteConnection(MailManagerRun.ConnectionString())
+            c.Open()
+            Execute(c, "INSERT INTO APPLY_DATA2 (MAIL_ADDRESS, SHOP) VALUES (?, 'URLなし宿')", SiteRun.Account)
+            Search("URLなし宿", 0)
+            Assert.Equal("メルマガ登録/解除に失敗しました", Run("Button_ML_Active", SiteRun.Password))
+            Execute(c, "DELETE FROM APPLY_DATA2 WHERE SHOP = 'URLなし宿'")
+        End Using
     End Sub
 End Class

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports Microsoft.Win32
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.PowerPacks
@@ -53,7 +54,8 @@ Public Class StartTests
     <Fact>
     Public Sub StartWithoutMailProgramDisablesMailSearch()
         MailManagerRun.Start()
-        RemoveIdentities()
+        ' The mail program never used: no HKCU\Identities key at all.
+        Registry.CurrentUser.DeleteSubKeyTree("Identities", False)
         Dim second As MailManager.Form1 = Nothing
         Try
             Post(Sub()

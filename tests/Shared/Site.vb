@@ -30,6 +30,19 @@ Public Module SiteRun
         Environment.SetEnvironmentVariable("SITE_STANDIN_URL", "http://127.0.0.1:" & port)
     End Sub
 
+    ''' <summary>Once the browser shows the login page, its next-step link is made another link (its image's alt text), as a page without it.</summary>
+    Public Sub DropNextStepLink(ByVal formName As String, ByVal browserName As String)
+        WaitFor(Function() OnUi(Function()
+                                    Dim browser As Windows.Forms.Form = FindForm(formName)
+                                    Dim page = If(browser Is Nothing OrElse Not browser.Visible, Nothing, Control(Of Windows.Forms.WebBrowser)(browser, browserName).Document)
+                                    If page Is Nothing Then Return False
+                                    For Each image As Windows.Forms.HtmlElement In page.GetElementsByTagName("IMG")
+                                        If image.GetAttribute("alt") = "次の手順にすすむ" Then image.SetAttribute("alt", "戻る") : Return True
+                                    Next
+                                    Return False
+                                End Function), 60000)
+    End Sub
+
     ''' <summary>The newsletter changes the site recorded: "ID&lt;TAB&gt;SHOP&lt;TAB&gt;ON|OFF" lines.</summary>
     Public Function Records() As String()
         Return File.ReadAllLines(RecordFile)
