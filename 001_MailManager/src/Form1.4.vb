@@ -462,6 +462,12 @@ BreakHere:
                     ' characters and fails a limit of 300.
                     MailBody = MailBody & "…"
                     TestFlag = 1
+                    ' The search for the next record begins 12 bytes past the previous start
+                    ' address.
+                    CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
+                    MsgStartAdr = CurrentAdr
+                    If CurrentAdr = 0 Or CurrentAdr > FileSize - 256 Then QuitExcecute = True
+                    Tempcnt = CurrentAdr
                     i = i + 1
 
                     ' A message with no arrival date is never listed.
@@ -480,13 +486,6 @@ BreakHere:
                     End If
                 Catch ex As Exception
                     Debug.Print(ex.Message)
-                Finally
-                    ' The search for the next record begins 12 bytes past the previous start
-                    ' address, also after a message that could not be read.
-                    CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
-                    MsgStartAdr = CurrentAdr
-                    If CurrentAdr = 0 Or CurrentAdr > FileSize - 256 Then QuitExcecute = True
-                    Tempcnt = CurrentAdr
                 End Try
             Loop
 

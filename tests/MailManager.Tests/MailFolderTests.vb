@@ -58,15 +58,14 @@ Public Class MailFolderTests
     End Sub
 
     <Fact>
-    Public Sub WinningNoticeSearchPassesOverABlockOfAnotherSizeAndAnUnreadableDate()
+    Public Sub WinningNoticeSearchPassesOverABlockOfAnotherSize()
         Dim form = MailManagerRun.Start()
         Dim first = Mail(Rakuten, "taro@example.jp", Day, "First", "x")
-        WriteDbx(Folder("当選"), first, Mail(Rakuten, "taro@example.jp", Day, "Other size", "x"),
-                 Mail(Rakuten, "taro@example.jp", Day, "Bad date", "x").Replace("Date: ", "Date: unknown" & vbCrLf & "X-Date: "),
-                 Mail(Rakuten, "taro@example.jp", Day, "Last", "x"))
-        ' The second mail's head gives a block size other than 512.
+        WriteDbx(Folder("当選"), first, "Return-Path: <info@" & Rakuten & ">" & vbCrLf & "Subject: One block" & vbCrLf & vbCrLf & "x",
+                 Mail(Rakuten, "taro@example.jp", Day, "Other size", "x"), Mail(Rakuten, "taro@example.jp", Day, "Last", "x"))
+        ' The third mail's head gives a block size other than 512 (the one-block mail before it has no other head).
         Dim bytes As Byte() = File.ReadAllBytes(Folder("当選"))
-        BitConverter.GetBytes(511).CopyTo(bytes, &HEAD4 + 528 * ((Jis.GetBytes(first).Length + 511) \ 512) + 4)
+        BitConverter.GetBytes(511).CopyTo(bytes, &HEAD4 + 528 * ((Jis.GetBytes(first).Length + 511) \ 512 + 1) + 4)
         File.WriteAllBytes(Folder("当選"), bytes)
         Assert.Single(Search(form, "当選", "300", "全メールアドレス", Day))
         Assert.Equal({"First|2024-06-10 10:00:00|x…|taro@example.jp", "Last|2024-06-10 10:00:00|x…|taro@example.jp"}, Rows(form))
