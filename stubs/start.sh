@@ -12,15 +12,11 @@ dotnet build "$top/$program/src/$exe.vbproj" -nologo -v q
 dir="$top/$program/src/bin/Debug"
 user=$(id -un)
 mkdir -p "$dir/C:/Documents and Settings/$user/log"
-# Windows with the mail program always holds HKCU\Identities, empty until an identity is made.
-mkdir -p "$HOME/.mono/registry/CurrentUser/identities"
 if [ -n "${MAIL_IDENTITY:-}" ]; then
     id=$(echo "$MAIL_IDENTITY" | tr A-Z a-z)
     mkdir -p "$HOME/.mono/registry/CurrentUser/identities/$id"
     folder="$dir/C:/Documents and Settings/$user/Local Settings/Application Data/Identities/$id/Microsoft/Outlook Express"
     mkdir -p "$folder"
-    # Outlook Express always keeps an Inbox.
-    ls "$folder"/*.dbx > /dev/null 2>&1 || : > "$folder/Inbox.dbx"
     # Mono maps backslashes when it opens a file but not in Directory.Exists: a link of the literal name.
     ln -sfn "$folder" "$dir/C:\\Documents and Settings\\$user\\Local Settings\\Application Data\\Identities\\$id\\Microsoft\\Outlook Express\\"
 fi

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports Microsoft.Win32
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.PowerPacks
@@ -55,7 +54,7 @@ Public Class StartTests
     Public Sub StartWithoutMailProgramDisablesMailSearch()
         MailManagerRun.Start()
         ' The mail program never used: no HKCU\Identities key at all.
-        Registry.CurrentUser.DeleteSubKeyTree("Identities", False)
+        RemoveIdentities()
         Dim second As MailManager.Form1 = Nothing
         Try
             Post(Sub()

@@ -47,6 +47,5 @@ Public Module ProgramSetup
 
     Public Sub RemoveIdentities()
         Registry.CurrentUser.DeleteSubKeyTree("Identities", False)
-        Registry.CurrentUser.CreateSubKey("Identities").Close()
     End Sub
 End Module

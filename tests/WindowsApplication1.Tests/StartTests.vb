@@ -79,13 +79,14 @@ Public Class StartTests
         ProgramRun.Start()
         Dim settings = CType(GetType(WindowsApplication1.Form1).Assembly.GetType("WindowsApplication1.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
         Using silent As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Parse("127.0.0.2"), 123)), f As New WindowsApplication1.Form1
+            Dim server As Object = settings("NtpServer")
             settings("NtpServer") = "127.0.0.2"
             Try
                 Dim check = Threading.Tasks.Task.Run(Function() GetType(WindowsApplication1.Form1).GetMethod("GetCurrentTimeByNTP", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing))
                 Dim failure = Assert.Throws(Of AggregateException)(Sub() check.Wait(30000))
                 Assert.Equal("NTP時刻取得エラー", failure.InnerException.InnerException.Message)
             Finally
-                settings("NtpServer") = "127.0.0.1"
+                settings("NtpServer") = server
             End Try
         End Using
     End Sub
