@@ -13,7 +13,7 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Pumps Windows messages every 10 ms so the form stays responsive while it waits. Returns True
-    ''' if hehe1 reaches 888 within WaitTime seconds and False on timeout; objIE is not read.
+    ''' if PageLoadState reaches 888 within WaitTime seconds and False on timeout; objIE is not read.
     ''' </summary>
     Private Function WaitLoop(ByRef objIE As Object, WaitTime As Single)
 
@@ -21,7 +21,7 @@ Partial Public Class Form1
 
         Dim RetC As Boolean = True
 
-        While Not hehe1 = 888
+        While Not PageLoadState = 888
 
             Application.DoEvents()
             System.Threading.Thread.Sleep(10)
@@ -33,10 +33,10 @@ Partial Public Class Form1
         End While
 
         ' Runs after both success and timeout: it logs the elapsed seconds, pauses one more
-        ' second, then clears hehe1 so the next call waits again.
+        ' second, then clears PageLoadState so the next call waits again.
         Logger("遷移完了 所要時間:" & (Date.Now() - StartT).TotalSeconds)
         System.Threading.Thread.Sleep(1000)
-        hehe1 = 0
+        PageLoadState = 0
 
         Return RetC
     End Function

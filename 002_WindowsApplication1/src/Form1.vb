@@ -41,7 +41,7 @@ Partial Public Class Form1
     ''' An Integer field starts at 0 until it is assigned. Because it is Public, any code holding a
     ''' reference to the form can change it, so the form is not its only writer.
     ''' </summary>
-    Public hehe1 As Integer                         '検索中ＩＤ
+    Public PageLoadState As Integer                 '検索中ＩＤ
     ''' <summary>
     ''' StopFlag and StartFlag are separate Integers that both start at 0. Nothing in these
     ''' declarations stops both from being nonzero at once, so code that checks them must decide

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Browser form that throws ApplicationException when its control is disposed while Form1.CloseFlg
-''' reads "0", and sets Form1.hehe1 to 888 whenever a page finishes loading.
+''' reads "0", and sets Form1.PageLoadState to 888 whenever a page finishes loading.
 ''' </summary>
 Public Class WebBrowser
 
@@ -12,6 +12,6 @@ Public Class WebBrowser
     End Sub
 
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
-        Form1.hehe1 = 888
+        Form1.PageLoadState = 888
     End Sub
 End Class
