@@ -383,7 +383,7 @@ Partial Public Class Form1
             WasteTime(1)
 
             ' A timeout here is ignored; the final three-second pause still runs.
-            If WaitLoop(ObjIE, 120) = False Then
+            If WaitLoop(ObjIE, WAIT_TIME) = False Then
             End If
 
             WasteTime(3)
@@ -423,7 +423,7 @@ Partial Public Class Form1
 
         While True
 
-            LoopChk = WaitLoop(objIE, 120)
+            LoopChk = WaitLoop(objIE, WAIT_TIME)
             WasteTime(3)
 
             ' An error page stops the run with an exception instead of a return code.
@@ -472,7 +472,7 @@ Partial Public Class Form1
 
                 Logger("GetTargetPageByURL遷移空振り　二度目待ち")
                 WasteTime(5)
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     Logger("GetTargetPageByURL遷移空振り　タイムアウト1")
                     ProbChk = 1
                     Exit While

@@ -114,7 +114,7 @@ Partial Public Class Form1
                     Call Logger("GetTargetPage遷移空振り　二度目待ち")
                     Call WasteTime(5)
 
-                    If WaitLoop(objIE, 120) = False Then
+                    If WaitLoop(objIE, WAIT_TIME) = False Then
                         Call Logger("GetTargetPage遷移空振り　タイムアウト1")
                         KaradoriCount = 1
                         Exit Do
@@ -143,7 +143,7 @@ Partial Public Class Form1
         ' set 1.
         If NaviSkipped = 1 Then
             Call WasteTime(1)
-            If WaitLoop(objIE, 120) = False Then KaradoriCount = 1
+            If WaitLoop(objIE, WAIT_TIME) = False Then KaradoriCount = 1
             Call WasteTime(3)
         ElseIf KFinish Then
             KaradoriCount = 2        '遷移済み
@@ -215,7 +215,7 @@ Partial Public Class Form1
                 Call WasteTime(2)
                 Call Logger("Id,Pwセット画面 遷移完了不完全なのでまた待つ")
 
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     Call Logger("Id,Pwセット画面　タイムアウト")
                     SetResult = 1
                     Exit Do
@@ -280,7 +280,7 @@ Partial Public Class Form1
                 Call Logger("Id, Pw遷移空振り　二度目待ち")
                 Call WasteTime(2)
 
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     Call Logger("Id, Pw遷移空振り　タイムアウト1")
                     SetResult = 1
                 End If

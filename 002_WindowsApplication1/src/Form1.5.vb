@@ -112,7 +112,7 @@ Partial Public Class Form1
 
         ' The second pause happens only after a successful wait. A False from WaitLoop is returned
         ' as is, and the caller decides what to do with it.
-        bolFound = WaitLoop(objIE, 120)
+        bolFound = WaitLoop(objIE, WAIT_TIME)
         If bolFound = True Then
             WasteTime(5)
         End If
@@ -277,7 +277,7 @@ Partial Public Class Form1
         WasteTime(5)
         ' This follows the same pattern as PickCategory, but the pause after a successful wait is
         ' shorter.
-        bolResult = WaitLoop(objIE, 120)
+        bolResult = WaitLoop(objIE, WAIT_TIME)
         If bolResult = True Then
             WasteTime(3)
         End If

@@ -155,7 +155,7 @@ Partial Public Class Form1
             If ApplyFound = 0 Then
                 Logger("Apply1遷移空振り　二度目待ち")
                 WasteTime(2)
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     Logger("Apply1遷移空振り　タイムアウト1")
                     MiscFound = 1
                     Exit Do
@@ -188,7 +188,7 @@ Partial Public Class Form1
         ' WaitLoop failure here is returned as 1 rather than thrown.
         If ApplyFound = 1 Or ApplyFoundC = 1 Then
             WasteTime(5)
-            If WaitLoop(objIE, 120) = False Then
+            If WaitLoop(objIE, WAIT_TIME) = False Then
                 MiscFound = 1
             End If
             WasteTime(5)
@@ -289,7 +289,7 @@ Partial Public Class Form1
             If AplyNextFound = 0 Then
                 Logger("Apply2遷移空振り　二度目待ち")
                 WasteTime(5)
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     MiscFound = 1
                     Logger("Apply2遷移空振り　タイムアウト1")
                     Exit Do
@@ -336,7 +336,7 @@ Partial Public Class Form1
         ' instead of throwing.
         If AplyNextFound = 1 Then
             WasteTime(1)
-            If WaitLoop(objIE, 120) = False Then
+            If WaitLoop(objIE, WAIT_TIME) = False Then
                 MiscFound = 1
             End If
             WasteTime(3)

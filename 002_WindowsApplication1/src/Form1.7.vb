@@ -227,13 +227,13 @@ Partial Public Class Form1
                     End If
                 Else
                     ' When the hotel count does not match the range, the page is taken as still
-                    ' loading. The code waits 5 seconds, then WaitLoop with 120, then 2 more
+                    ' loading. The code waits 5 seconds, then WaitLoop with WAIT_TIME, then 2 more
                     ' seconds, and rescans. It returns 1 when WaitLoop reports failure or when 60
                     ' seconds have passed since dt1.
                     If iChk = 0 Then
                         Logger("Listpage遷移空振り　二度目待ち")
                         WasteTime(5)
-                        If WaitLoop(objIE, 120) = False Then
+                        If WaitLoop(objIE, WAIT_TIME) = False Then
                             Logger("Listpage遷移空振り　タイムアウト")
                             iRetry = 1
                             Exit Do
@@ -257,7 +257,7 @@ Partial Public Class Form1
             ' the result into 1; otherwise the result stays 0.
             If iChk = 1 Then
                 WasteTime(1)
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     iRetry = 1
                 End If
                 WasteTime(3)

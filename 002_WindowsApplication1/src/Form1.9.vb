@@ -195,7 +195,7 @@ Partial Public Class Form1
             WasteTime(5)
             ' A True result is treated as the login page being ready. Any other result skips the
             ' login and only logs a timeout.
-            TimeOutFg = WaitLoop(WebBrowser1, 120)
+            TimeOutFg = WaitLoop(WebBrowser1, WAIT_TIME)
 
             If TimeOutFg = True Then
 
@@ -351,7 +351,7 @@ Partial Public Class Form1
         Dim WaitMsg As String = ""
 
         WasteTime(3)
-        If WaitLoop(objIE, 120) = False Then
+        If WaitLoop(objIE, WAIT_TIME) = False Then
             '待ち時間終了
             WaitMsg = "楽天トラベルトップ画面が出ません"
             Throw New ApplicationException(WaitMsg)
