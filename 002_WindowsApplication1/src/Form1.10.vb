@@ -404,7 +404,6 @@ Partial Public Class Form1
 
             DelCache.Enabled = False
             CacheDel.Visible = True
-            Dim str1 As String = ""
             WasteTime(3)
             ManageCache.MainD()
             MsgBox("キャッシュ削除完了")

@@ -154,7 +154,6 @@ Partial Public Class Form1
         keypos2 = InStr(Keypos, TgtStr, ToKeyWord)
 
         keypos1 = Keypos
-        keypos2 = KeyPos2
 
         Return Mid(TgtStr, Keypos, KeyPos2 - Keypos)
 
@@ -261,7 +260,6 @@ Partial Public Class Form1
         Dim StartTime As New Date
 
         StartTime = Date.Now
-        Dim startTimeO = StartTime.ToOADate
 
         Do While StartTime.AddSeconds(ttw) > Date.Now
             Application.DoEvents()
@@ -334,7 +332,6 @@ Partial Public Class Form1
     ''' New=False expects the file to exist already. Any failure is rethrown as ItemChkException.
     ''' </summary>
     Private Function SetConnectionString()
-        Dim MyDir As String = AppDomain.CurrentDomain.BaseDirectory
         Dim dbpath As String = ""
 
         Try
@@ -403,16 +400,12 @@ Partial Public Class Form1
 
         Dim objCells As Object
         Dim Retc As Integer
-        Dim LoopChk As Boolean = True
         Dim picWalk As Byte = 0
         Dim ProbChk As Byte
         Dim ExecFlag As Byte = 0
         Dim ftk1 As Date = Date.Now
         Dim dd As Integer = 0
-        Dim keypos1 As Integer = 0
-        Dim keypos2 As Integer = 0
         Dim ko As Integer = 0
-        Dim taku1 As Integer = 0
         Dim taku2 As Integer = 0
         Dim yo2 As Integer = 0
 
@@ -423,7 +416,7 @@ Partial Public Class Form1
 
         While True
 
-            LoopChk = WaitLoop(objIE, WAIT_TIME)
+            WaitLoop(objIE, WAIT_TIME)
             WasteTime(3)
 
             ' An error page stops the run with an exception instead of a return code.

@@ -164,8 +164,6 @@ Partial Public Class Form1
         ' naviclicked is set to 1 once the next-step link has been clicked; it ends the second
         ' loop and is written to the log.
         Dim naviclicked As Byte
-        Dim innerTextCt As Integer = 0
-        Dim NaviClicked2 As Boolean = True
         Dim InputNaviId As Boolean = False
         ' SetResult is 0 on success and 1 on a timeout; a timeout in the first stage throws
         ' instead of returning 1.
@@ -311,12 +309,10 @@ Partial Public Class Form1
     ''' so "".
     ''' </summary>
     Private Function RightSp(ByVal Str1 As String, ByVal Str2 As String, ByVal AdjustValue As Integer)
-        Dim EncShift As System.Text.Encoding
         Dim ReturnVal As Integer
 
 
         If Len(Str1) <= 0 Or Len(Str2) <= 0 Then
-            EncShift = System.Text.Encoding.GetEncoding("Shift_JIS")
             If Len(Str2) <= 0 Then
                 ReturnVal = 0
             End If
@@ -339,14 +335,12 @@ Partial Public Class Form1
     ''' all of Str1.
     ''' </summary>
     Private Function LeftSp(ByVal Str1 As String, ByVal Str2 As String, ByVal AdjustValue As Integer)
-        Dim EncShift As System.Text.Encoding
         Dim ReturnVal As Integer
 
 
         ' A negative length is logged and replaced by 0, so the result is "" instead of an
         ' exception from Strings.Left.
         If Len(Str1) <= 0 Or Len(Str2) + AdjustValue < 0 Then
-            EncShift = System.Text.Encoding.GetEncoding("Shift_JIS")
             Logger("----- Left処理 -----  Str1 = " & Str1 & " Str2 = " & Str2 & " AdjustValue=" & AdjustValue)
             If Len(Str2) + AdjustValue <= 0 Then
                 ReturnVal = 0
@@ -365,15 +359,10 @@ Partial Public Class Form1
     End Function
 
     Private Function MidSp(ByVal Str1 As String, ByVal Str2 As String)
-        Dim r1, r2 As Integer
-        Dim EncShift As System.Text.Encoding
+        Dim r2 As Integer
 
 
         If Len(Str1) <= 0 Or Len(Str2) <= 0 Then
-            EncShift = System.Text.Encoding.GetEncoding("Shift_JIS")
-            If Len(Str1) <= 0 Then
-                r1 = 0
-            End If
             If Len(Str2) <= 0 Then
                 r2 = 0
             End If

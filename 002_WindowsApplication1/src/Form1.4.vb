@@ -175,11 +175,9 @@ Partial Public Class Form1
 
         Dim connection As New SQLiteConnection()
 
-        Dim CurProcName As String = ""
         Dim OsVer As String = ""
         Dim winID As Security.Principal.WindowsIdentity = Security.Principal.WindowsIdentity.GetCurrent()
         Dim winPrincipal As New Security.Principal.WindowsPrincipal(winID)
-        Dim UserName As String = ""
         Dim iVol As Integer = 0
         Dim dirLogBase As String = ""
 
@@ -247,8 +245,6 @@ Partial Public Class Form1
             MessageBox.Show("記録用ファイルが開かれています。閉じて下さい。")
             Exit Sub
         End If
-
-        Dim enc = System.Text.Encoding.GetEncoding("Shift_JIS")
 
         Logger(" ------------------------ Load Start ----------------------------")
         Logger("logdir=" & LogDir.Text)

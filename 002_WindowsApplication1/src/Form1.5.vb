@@ -26,18 +26,13 @@ Partial Public Class Form1
 
         ' A non-empty keyword takes the keyword path; otherwise the category link named by
         ' Cb_Ichiran is clicked. Either way, the method ends with the same pause and wait.
-        Dim PickFound, PickURL As Boolean
         Dim objDIV, objOPTION As Object
-        Dim objFORM, objListNo, objInput, objA As Object
-        Dim x, intLp As Integer
+        Dim objInput, objA As Object
         Dim intFind As Byte
         Dim intFindkey As Integer
-        Dim arrCheckBox, bolFound, bolFound2 As Boolean
-        Dim n As Integer = 0
+        Dim bolFound As Boolean
         intFind = 0
         intFindkey = 0
-
-        x = 0
 
         'キーワード有り
         If SearchKeyword.Text <> "" Then
@@ -128,15 +123,12 @@ Partial Public Class Form1
 
         ' DoFilter first applies category presets to the form checkboxes, then copies every
         ' checkbox state onto the page, then resubmits the search.
-        Dim i, n, m As Object
-        Dim bolResult, bolResult2 As Boolean
-        Dim objTag, objFORM, objFORM2, ObjTag2 As Object
+        Dim i, n As Object
+        Dim bolResult As Boolean
+        Dim objTag, ObjTag2 As Object
         ' Only indexes 0 to 16 are used. The names must stay uppercase because ChooseArea compares
         ' them with the uppercased value of each input.
         Dim myTies(20) As String
-        Dim myTie2 As String
-        Dim intf As Integer = 0
-        myTie2 = ""
         myTies(0) = "HOKKAIDO"
         myTies(1) = "TOHOKU"
         myTies(2) = "KITAKANTO"

@@ -11,12 +11,9 @@ Partial Public Class Form1
     ''' appears before the retry loop ends.
     ''' </summary>
     Private Function ApplyPage1(ByRef ClickLineInfo1 As ClickLineInfo, ByRef objIE As Object, ByRef Connection As Object, ByVal IsPlanChkDone As Boolean)
-        Dim ClickedLine As String 'クリックオブジェクト判定キー
-        Dim PresentNLineFlg As Byte = 0 '１：プレゼント名一致 0:不一致
         ' 0 means no match, 1 means the h3 title matched, and 2 means the entry period was read
         ' too, which is what lets the database check and click run.
         Dim PresentNFound As Byte = 0 '1: プレゼント名セクション発見
-        Dim AfterTagPos As Integer = 0 '""の次の文字の位置を""内のデータ文字数に使う
         Dim Times As String = ""
         Dim CText As String = ""
         Dim StartPos As Integer = 0
@@ -27,7 +24,6 @@ Partial Public Class Form1
         Dim HotelCodeFound As Byte = 0
         Dim ApplyFoundC As Byte = 0 '0:未発見　１：発見
         Dim WaitedTime As TimeSpan
-        Dim ShohinCode As String = ""
         Dim objElement As New Object
         Dim ApplyRegNEle As New Object
         Dim PFStartDate As Date
@@ -214,15 +210,10 @@ Partial Public Class Form1
     ''' </summary>
     Private Function ApplyPage2(ByRef ClickLineInfo1 As ClickLineInfo, ByRef objIE As Object) As Object
         Dim objElement As Object
-        Dim objForm As Object
         Dim objInput As Object
-        Dim objInputSubmit As Object
         Dim i As Integer
         Dim WaitedTime As TimeSpan
         Dim AplyNextFound As Byte = 0
-        Dim TargetApplyFound As Integer = 0
-        Dim AppNFound As Integer = 0
-        Dim Pass As Byte = 1 'Applyページへの次ページへのボタン押下処理　空振り対策
         Dim MiscFound As Byte = 0
         Dim PFStartDate As Date
         Dim ExpireApp As Integer = 0

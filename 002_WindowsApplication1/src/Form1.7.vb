@@ -35,7 +35,6 @@ Partial Public Class Form1
 
         Dim iStartTo As Integer = 0
         Dim icountTo As Integer = 0
-        Dim iMaxPage As Integer = 0
         ' Number of hotels the page's range text says are shown, used to tell whether every hotel
         ' block has rendered.
         Dim thres As Integer = 0
@@ -182,7 +181,6 @@ Partial Public Class Form1
                                         Exit For
                                     End If
                                     Dim j2 As Integer
-                                    iMaxPage = 1
                                     ' The done-list is rebuilt as 101 fresh entries (indexes 0 to
                                     ' 100) before moving on, so the next page starts with nothing
                                     ' marked done.

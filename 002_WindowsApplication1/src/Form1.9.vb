@@ -171,9 +171,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ChkLogInOkMain(ByVal OkNg As Label, ByVal Id As String, ByVal Pw As String)
         Dim CurrentUrl As String = ""
-        Dim ClickInfo As New ClickLineInfo
         Dim TimeOutFg As Boolean = False
-        Dim PageLoopEnd As Boolean = False
         Dim Msg As String = ""
         Dim WebBrowser1 As System.Windows.Forms.WebBrowser
 
