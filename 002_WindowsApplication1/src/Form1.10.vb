@@ -124,14 +124,14 @@ Partial Public Class Form1
     ''' console.
     ''' </summary>
     Private Sub Button9_Click(sender As Object, e As EventArgs)
-        Dim d1, d2 As Date
-        d1 = Date.Now
+        Dim LoopStart, LoopEnd As Date
+        LoopStart = Date.Now
         For i1 As Integer = 1 To 499999999
 
         Next
 
-        d2 = Date.Now
-        Console.WriteLine(d2 - d1)
+        LoopEnd = Date.Now
+        Console.WriteLine(LoopEnd - LoopStart)
 
     End Sub
 

@@ -105,7 +105,7 @@ Partial Public Class Form1
         Dim sqlite_command As SQLiteCommand
         sqlite_command = Connection.CreateCommand()
 
-        Dim cc As Integer = 0
+        Dim RowCount As Integer = 0
         Dim sqlite_datareader As SQLiteDataReader
         Dim rc As Byte = 0
 
@@ -126,13 +126,13 @@ Partial Public Class Form1
         ' for.
         While sqlite_datareader.Read
 
-            cc += 1
+            RowCount += 1
 
         End While
         sqlite_datareader.Close()
         sqlite_command.Dispose()
 
-        If cc > 0 Then
+        If RowCount > 0 Then
             rc = 1
         End If
 
@@ -181,27 +181,27 @@ Partial Public Class Form1
     ''' </summary>
     Private Function IsInDoneList(ByVal PgInfo As String, ByRef DoneList() As ClickLineInfo)
 
-        Dim rb As Integer = 0
+        Dim MatchFound As Integer = 0
         Dim StrTemp As String
-        Dim aa As Integer
+        Dim idx As Integer
         Dim rc As Integer = -1
 
         ' The scan stops at the first entry with an empty PresentName, or after index 100.
         ' Example: names "A", "B", "" with a match on "A" leave rc at 0, 1, 2, so the function
         ' returns 2.
-        For aa = 0 To 100
+        For idx = 0 To 100
 
             ' Turns backslash-escaped single and double quotes back into plain quotes so the name
             ' can be compared with page text.
-            StrTemp = Replace(Replace(DoneList(aa).PresentName, "\'", "'"), "\""", """")
-            If MojiBakeFix(LeftSp(PgInfo, StrTemp, 0)) = StrTemp And StrTemp <> "" Then rb = 1
+            StrTemp = Replace(Replace(DoneList(idx).PresentName, "\'", "'"), "\""", """")
+            If MojiBakeFix(LeftSp(PgInfo, StrTemp, 0)) = StrTemp And StrTemp <> "" Then MatchFound = 1
 
             rc += 1
 
-            If DoneList(aa).PresentName = "" Then Exit For
+            If DoneList(idx).PresentName = "" Then Exit For
 
         Next
-        If rb = 1 Then
+        If MatchFound = 1 Then
 
             Return rc
 
@@ -360,22 +360,22 @@ Partial Public Class Form1
         'LogOut
         Dim DivObj As Object
         Dim DivObj2 As Object
-        Dim bb As Byte = 0
+        Dim LogoutClicked As Byte = 0
 
         For Each DivObj In ObjIE.Document.GetElementsByTagName("DIV")
             If Mid(Trim(DivObj.outerhtml), 3, Len("<DIV class=message")) = "<DIV class=message" Then
                 For Each DivObj2 In DivObj.GetElementsByTagName("A")
                     If Strings.Left(DivObj2.OuterText, 5) = "ログアウト" Then
-                        bb = 1
+                        LogoutClicked = 1
                         DivObj2.InvokeMember("click")
                         Exit For
                     End If
                 Next
-                If bb = 1 Then Exit For
+                If LogoutClicked = 1 Then Exit For
             End If
         Next
 
-        If bb = 1 Then
+        If LogoutClicked = 1 Then
 
             WasteTime(1)
 
@@ -400,14 +400,14 @@ Partial Public Class Form1
 
         Dim objCells As Object
         Dim Retc As Integer
-        Dim picWalk As Byte = 0
+        Dim PicCount As Byte = 0
         Dim ProbChk As Byte
         Dim ExecFlag As Byte = 0
-        Dim ftk1 As Date = Date.Now
-        Dim dd As Integer = 0
-        Dim ko As Integer = 0
-        Dim taku2 As Integer = 0
-        Dim yo2 As Integer = 0
+        Dim NaviStart As Date = Date.Now
+        Dim TildePos As Integer = 0
+        Dim RangeFrom As Integer = 0
+        Dim KenPos As Integer = 0
+        Dim RangeTo As Integer = 0
 
         objIE.Navigate(strURL)
         WasteTime(5)
@@ -425,34 +425,34 @@ Partial Public Class Form1
 
             'ページ送りの一覧件数
             For Each objCells In objIE.Document.GetElementsByTagName("span")
-                ' Reads the shown range from text like "1～20件表示". The number before ～ becomes ko
-                ' and the number between ～ and 件表示 becomes yo2, so Retc = 20 - 1 + 1 = 20 expected
+                ' Reads the shown range from text like "1～20件表示". The number before ～ becomes RangeFrom
+                ' and the number between ～ and 件表示 becomes RangeTo, so Retc = 20 - 1 + 1 = 20 expected
                 ' entries.
                 If Mid(Trim(objCells.outerhtml), 1, Len("<span class=blackspan")) = "<SPAN class=blackspan" Then
-                    dd = InStr(1, objCells.outertext, "～")
-                    taku2 = InStr(1, objCells.outertext, "件表示")
-                    If dd > 0 And taku2 > 0 Then
-                        ko = Int32.Parse(Strings.Left(objCells.outertext, dd - 1))
-                        yo2 = Int32.Parse(Mid(objCells.outertext, dd + 1, taku2 - dd - 1))
+                    TildePos = InStr(1, objCells.outertext, "～")
+                    KenPos = InStr(1, objCells.outertext, "件表示")
+                    If TildePos > 0 And KenPos > 0 Then
+                        RangeFrom = Int32.Parse(Strings.Left(objCells.outertext, TildePos - 1))
+                        RangeTo = Int32.Parse(Mid(objCells.outertext, TildePos + 1, KenPos - TildePos - 1))
                     End If
                     Exit For
                 End If
             Next
 
-            picWalk = 0
+            PicCount = 0
 
-            Retc = yo2 - ko + 1
+            Retc = RangeTo - RangeFrom + 1
 
             'LeftPicの数
             For Each objCells In objIE.document.GetElementsByTagName("IMG")
                 ' Counts images with class leftPic. The page counts as loaded only when this count
                 ' equals Retc.
                 If StrConv(LeftSp(Trim(objCells.outerhtml), "<IMG class=leftPic", 0), vbUpperCase) = "<IMG CLASS=LEFTPIC" Then
-                    picWalk += 1
+                    PicCount += 1
                 End If
             Next
 
-            If picWalk = Retc Then
+            If PicCount = Retc Then
                 ExecFlag = 1
             End If
 
@@ -478,9 +478,9 @@ Partial Public Class Form1
             End If
 
 
-            ' Overall limit: once more than 60 seconds have passed since ftk1 (set before
+            ' Overall limit: once more than 60 seconds have passed since NaviStart (set before
             ' navigating), it gives up with ProbChk 1.
-            If (Date.Now - ftk1).TotalSeconds > 60 Then
+            If (Date.Now - NaviStart).TotalSeconds > 60 Then
                 Logger("GetTargetPageByURL遷移空振り　タイムアウト2")
                 ProbChk = 1
                 Exit While

@@ -18,8 +18,8 @@ Partial Public Class Form1
                                  ByRef StrURL As String, _
                                  ByRef PageCt As Integer, _
                                   ByVal EndPage As Integer)
-        Dim nA As Integer = 0
-        Dim nB As Integer = 0
+        Dim FromPos As Integer = 0
+        Dim ToPos As Integer = 0
         ' Byte counter used to find the photo to click: it is set to 10 at the left picture and
         ' becomes 11 when the photo image is seen.
         Dim ImgCt As Byte = 0
@@ -30,14 +30,14 @@ Partial Public Class Form1
         ' Start time for the 60-second limit on waiting for the result list to finish loading.
         Dim dt1 As Date
         Dim iCt As Integer = 0
-        Dim iCt4 As Integer = 0
+        Dim DetailPos As Integer = 0
         dt1 = Date.Now
 
         Dim iStartTo As Integer = 0
         Dim icountTo As Integer = 0
         ' Number of hotels the page's range text says are shown, used to tell whether every hotel
         ' block has rendered.
-        Dim thres As Integer = 0
+        Dim ExpectedCount As Integer = 0
         Dim iLp As Integer = 0
         FlagNextpage = False
         Try
@@ -49,17 +49,17 @@ Partial Public Class Form1
                 End If
 
                 ' The first span whose outerHTML starts with the blackspan class holds text such
-                ' as "31～60件表示". With that text, nA is 3 and nB is 6, so the range is parsed as 31
+                ' as "31～60件表示". With that text, FromPos is 3 and ToPos is 6, so the range is parsed as 31
                 ' to 60. The comparison uses an upper-case tag because the browser returns tags
                 ' that way. A non-numeric range makes Integer.Parse throw, and that ends up in the
                 ' Catch.
                 For Each elem As Object In objIE.Document.GetElementsByTagName("span")
                     If Mid(Trim(elem.outerhtml), 1, Len("<span class=blackspan")) = "<SPAN class=blackspan" Then
-                        nA = InStr(1, elem.outertext, "～")
-                        nB = InStr(1, elem.outertext, "件表示")
-                        If nA > 0 And nB > 0 Then
-                            iStartTo = Integer.Parse(Microsoft.VisualBasic.Left(elem.outertext, nA - 1))
-                            icountTo = Integer.Parse(Mid(elem.outertext, nA + 1, nB - nA - 1))
+                        FromPos = InStr(1, elem.outertext, "～")
+                        ToPos = InStr(1, elem.outertext, "件表示")
+                        If FromPos > 0 And ToPos > 0 Then
+                            iStartTo = Integer.Parse(Microsoft.VisualBasic.Left(elem.outertext, FromPos - 1))
+                            icountTo = Integer.Parse(Mid(elem.outertext, FromPos + 1, ToPos - FromPos - 1))
                         End If
                         Exit For
                     End If
@@ -75,13 +75,13 @@ Partial Public Class Form1
                         Exit For
                     End If
                 Next
-                ' For a range of 31 to 60, thres is 60 - 31 + 1 = 30.
-                thres = icountTo - iStartTo + 1
-                nA = 0
-                nB = 0
+                ' For a range of 31 to 60, ExpectedCount is 60 - 31 + 1 = 30.
+                ExpectedCount = icountTo - iStartTo + 1
+                FromPos = 0
+                ToPos = 0
                 iCt = 0
                 ' Counts the clickable hotel blocks. The page is processed only when this count
-                ' equals thres; otherwise it is treated as still loading.
+                ' equals ExpectedCount; otherwise it is treated as still loading.
                 For Each elem As Object In objIE.Document.GetElementsByTagName("DIV")
 
                     If Mid(Trim(elem.outerhtml), 3, Len("<DIV class=hotel onclick")) = "<DIV class=hotel onclick" Then
@@ -90,7 +90,7 @@ Partial Public Class Form1
 
                 Next
                 iLp = iCt
-                If iLp = thres Then
+                If iLp = ExpectedCount Then
                     iCt = 0
                     ' iCt is reused here to count hotels already in DoneList. Each pass of the For
                     ' walks all hotel blocks from the top until one is clicked or the page is
@@ -102,12 +102,12 @@ Partial Public Class Form1
                                 ' closes the onclick handler, so "#P123';" gives "P123". If "#P"
                                 ' or "detail.do?" is missing, the value from the previous hotel
                                 ' stays in ClickLineInfo1.
-                                nA = InStr(1, elem.outerhtml, "#P")
-                                iCt4 = InStr(1, elem.outerhtml, "detail.do?")
-                                If nA > 0 And iCt4 > 0 Then
-                                    nB = InStr(nA, elem.outerhtml, "';")
-                                    If nB - nA - 1 > 0 Then
-                                        ClickLineInfo1.PresentId = Mid(elem.outerhtml, nA + 1, nB - nA - 1)
+                                FromPos = InStr(1, elem.outerhtml, "#P")
+                                DetailPos = InStr(1, elem.outerhtml, "detail.do?")
+                                If FromPos > 0 And DetailPos > 0 Then
+                                    ToPos = InStr(FromPos, elem.outerhtml, "';")
+                                    If ToPos - FromPos - 1 > 0 Then
+                                        ClickLineInfo1.PresentId = Mid(elem.outerhtml, FromPos + 1, ToPos - FromPos - 1)
                                     End If
                                 End If
                                 For Each para As Object In elem.GetElementsByTagName("p")

@@ -153,9 +153,9 @@ Partial Public Class Form1
     Private Function IdChk(ByRef objIE As Object)
 
         Dim Chk As Byte = 0
-        For Each get_tasks In objIE.Document.GetElementsByTagName("DIV")
+        For Each Element In objIE.Document.GetElementsByTagName("DIV")
 
-            If InStr(get_tasks.outerText, "ユーザID・パスワードに誤りがあるか、登録されていません。") > 0 Then
+            If InStr(Element.outerText, "ユーザID・パスワードに誤りがあるか、登録されていません。") > 0 Then
                 Chk = 1
                 Exit For
             End If
@@ -234,9 +234,9 @@ Partial Public Class Form1
     Private Function ChkLogInOk(ByRef objIE As Object)
 
         Dim Chk As Boolean = True
-        For Each get_tasks In objIE.Document.GetElementsByTagName("P")
+        For Each Element In objIE.Document.GetElementsByTagName("P")
 
-            If InStr(get_tasks.OuterText, "ユーザID、パスワードの入力に誤りがあるか登録されていません。") > 0 Then
+            If InStr(Element.OuterText, "ユーザID、パスワードの入力に誤りがあるか登録されていません。") > 0 Then
                 Chk = False
                 Exit For
             End If
