@@ -5,11 +5,11 @@ Partial Public Class Form1
     '0：成功
     '2：遷移済
     '1：エラー
-    Private Function GetTargePage(ByVal strURL As String, ByRef objIE As Object, ByVal KeyString As String, ByVal SkipNumber As Integer)
-        ' NaviSkipped becomes 1 only when a link whose text equals KeyString has been clicked, and
+    Private Function GetTargetPage(ByVal strURL As String, ByRef objIE As Object, ByVal KeyString As String, ByVal SkipNumber As Integer)
+        ' LinkClicked becomes 1 only when a link whose text equals KeyString has been clicked, and
         ' after the loop it selects the wait for the next page instead of the "already moved"
         ' result.
-        Dim NaviSkipped As Byte = 0
+        Dim LinkClicked As Byte = 0
         Dim NaviChk As Byte = 0
 
         'ここから追加　－　2k6.7.16　－
@@ -102,7 +102,7 @@ Partial Public Class Form1
                 For Each deliveryform3 As HtmlElement In objIE.Document.GetElementsByTagName("A")
                     If deliveryform3.OuterText = KeyString Then
                         KaradoriCount = 0
-                        NaviSkipped = 1
+                        LinkClicked = 1
                         deliveryform3.InvokeMember("click")
                         Exit For
                     End If
@@ -110,7 +110,7 @@ Partial Public Class Form1
 
                 ' No matching link was found, so the code pauses, waits for the page load, and
                 ' then scans again on the next pass.
-                If NaviSkipped = 0 Then
+                If LinkClicked = 0 Then
                     Call Logger("GetTargetPage遷移空振り　二度目待ち")
                     Call WasteTime(5)
 
@@ -141,7 +141,7 @@ Partial Public Class Form1
         ' After a click the code waits for the next page, and a failed wait turns the result into
         ' 1. When no click happened on the last page, the result becomes 2 even if a timeout had
         ' set 1.
-        If NaviSkipped = 1 Then
+        If LinkClicked = 1 Then
             Call WasteTime(1)
             If WaitLoop(objIE, WAIT_TIME) = False Then KaradoriCount = 1
             Call WasteTime(3)

@@ -191,11 +191,11 @@ Partial Public Class Form1
                                     For j2 = 0 To 100
                                         DoneList(j2) = New ClickLineInfo
                                     Next j2
-                                    ' GetTargePage follows the "次の30件" link. A result of 0 returns
+                                    ' GetTargetPage follows the "次の30件" link. A result of 0 returns
                                     ' 4 after increasing PageCt and saving the new page's URL in
                                     ' StrURL. A result of 1 returns 1 and a result of 2 returns 2.
                                     ' Any other value keeps looping over the hotel blocks.
-                                    iRetry = GetTargePage(StrURL, objIE, "次の30件", 0)
+                                    iRetry = GetTargetPage(StrURL, objIE, "次の30件", 0)
                                     If iRetry = 0 Then
                                         iChk = 4
                                         iRetry = 4

@@ -173,7 +173,7 @@ Partial Public Class Form1
     ''' <remarks></remarks>
     Private Sub StartBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartBtn.Click
         ' Holds the Byte result codes of the page helpers; each branch below reads them, for
-        ' example 1 as a time-out from GetTargePage and ListPage.
+        ' example 1 as a time-out from GetTargetPage and ListPage.
         Dim RvTmp As Byte = 0 '関数の戻り値の格納用変数
         Dim RvTmp2 As Byte = 0
         Dim ListClick As ClickLineInfo '懸賞クリックリスト構造体
@@ -421,7 +421,7 @@ Partial Public Class Form1
                     RvTmp = 0
                     ' The newest order is reached by first choosing the nearest-deadline order and
                     ' then choosing newest again. A code of 1 means a time-out and aborts the run.
-                    RvTmp = GetTargePage(FirstURL, WB, "締切りが近い順", 0)
+                    RvTmp = GetTargetPage(FirstURL, WB, "締切りが近い順", 0)
                     If RvTmp = 1 Then
                         FailureMsg = "新着順　が選べません1 タイムアウト"
                         Throw New ApplicationException(FailureMsg)
@@ -429,14 +429,14 @@ Partial Public Class Form1
 
                     RvTmp = 0
                     FirstURL = WB.Url.ToString()
-                    RvTmp = GetTargePage(FirstURL, WB, "新着順", 0)
+                    RvTmp = GetTargetPage(FirstURL, WB, "新着順", 0)
                     If RvTmp = 1 Then
                         FailureMsg = "新着順　が選べません2 タイムアウト"
                         Throw New ApplicationException(FailureMsg)
                     End If
                 Else
                     RvTmp = 0
-                    RvTmp = GetTargePage(FirstURL, WB, ComboNarabi.Text, 0)
+                    RvTmp = GetTargetPage(FirstURL, WB, ComboNarabi.Text, 0)
                     If RvTmp = 1 Then
                         FailureMsg = "該当ページが出ません タイムアウト"
                         Throw New ApplicationException(FailureMsg)
@@ -455,7 +455,7 @@ Partial Public Class Form1
                     For i = 1 To FromPage - 1
 
                         RvTmp = 0
-                        RvTmp = GetTargePage(FirstURL, WB, "次の30件", 0)
+                        RvTmp = GetTargetPage(FirstURL, WB, "次の30件", 0)
                         If RvTmp = 2 Then
                             Exit For
                         ElseIf RvTmp = 1 Then

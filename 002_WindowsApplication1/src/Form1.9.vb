@@ -171,7 +171,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ChkLogInOkMain(ByVal OkNg As Label, ByVal Id As String, ByVal Pw As String)
         Dim CurrentUrl As String = ""
-        Dim TimeOutFg As Boolean = False
+        Dim PageReady As Boolean = False
         Dim Msg As String = ""
         Dim WebBrowser1 As System.Windows.Forms.WebBrowser
 
@@ -193,9 +193,9 @@ Partial Public Class Form1
             WasteTime(5)
             ' A True result is treated as the login page being ready. Any other result skips the
             ' login and only logs a timeout.
-            TimeOutFg = WaitLoop(WebBrowser1, WAIT_TIME)
+            PageReady = WaitLoop(WebBrowser1, WAIT_TIME)
 
-            If TimeOutFg = True Then
+            If PageReady = True Then
 
                 WasteTime(2)
                 ' A login page whose next-step link never came (1) is no login either.
