@@ -398,7 +398,7 @@ Partial Public Class Form1
     ''' The button is disabled until the clear finishes, so a second click cannot start another
     ''' clear. WasteTime(3) runs before ManageCache.MainD.
     ''' </summary>
-    Private Sub Button4_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelCache.Click
+    Private Sub DelCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelCache.Click
 
         If MsgBox("一時ファイルを削除します。よろしいですか？", MsgBoxStyle.OkCancel, "ぐるぐる君") = MsgBoxResult.Ok Then
 

@@ -309,7 +309,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Button4_Click(ByVal sender As Object, _
+    Private Sub TellFriend_Click(ByVal sender As Object, _
                               ByVal e As EventArgs) Handles TellFriend.Click
 
         Try
@@ -323,7 +323,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Button5_Click(ByVal sender As Object, _
+    Private Sub GoWeb_Click(ByVal sender As Object, _
                              ByVal e As EventArgs) Handles GoWeb.Click
         Dim MyIE As Object = Nothing
         Try
@@ -361,7 +361,7 @@ Partial Public Class Form1
     Private Sub Check_ML1_CheckedChanged(ByVal sender As System.Object, _
                                          ByVal e As System.EventArgs) Handles Check_ML1.CheckedChanged
     End Sub
-    Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, _
+    Private Sub Cb_METROPOLITANAREA_CheckedChanged(ByVal sender As System.Object, _
                                         ByVal e As System.EventArgs) Handles Cb_METROPOLITANAREA.CheckedChanged
 
     End Sub
@@ -414,7 +414,7 @@ Partial Public Class Form1
         Cb_ON.Checked = False
     End Sub
 
-    Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, _
+    Private Sub Rd_Category_CheckedChanged(ByVal sender As System.Object, _
                                             ByVal e As System.EventArgs) Handles Rd_Category.CheckedChanged
         ' CheckedChanged fires for the radio button being unchecked as well as the one being
         ' checked, so the list is rebuilt only when this button becomes checked. Clearing first
@@ -429,7 +429,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, _
+    Private Sub Rd_Present_CheckedChanged(ByVal sender As System.Object, _
                                             ByVal e As System.EventArgs) Handles Rd_Present.CheckedChanged
         If Rd_Present.Checked = True Then
             Cb_Ichiran.Items.Clear()
@@ -448,7 +448,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, _
+    Private Sub Rd_Chumoku_CheckedChanged(ByVal sender As System.Object, _
                                             ByVal e As System.EventArgs) Handles Rd_Chumoku.CheckedChanged
 
         ' Unlike the other two lists, this branch leaves DropDownStyle as it was, so it keeps

@@ -304,7 +304,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Opens a support-mail draft in the default MAPI client, with the current log file attached.
     ''' </summary>
-    Private Sub Button6_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseQuiry.Click
+    Private Sub UseQuiry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UseQuiry.Click
         Try
 
             Dim msession As MSMAPI.MAPISession = New MSMAPI.MAPISession
