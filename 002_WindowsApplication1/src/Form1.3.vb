@@ -46,19 +46,19 @@ Partial Public Class Form1
             End If
 
             '２００件ローディングしたか　－2k6.2.02 add-
-            For Each deliveryform In objIE.Document.GetElementsByTagName("span")
+            For Each SpanElem In objIE.Document.GetElementsByTagName("span")
                 ' Only the first span with this class prefix is examined; Exit For leaves the loop
                 ' whether or not its text held a range.
-                If Mid(Trim(deliveryform.outerhtml), 1, Len("<span class=blackspan")) = "<SPAN class=blackspan" Then
-                    Dim outerT As Integer = InStr(1, deliveryform.outertext, "～", vbBinaryCompare)
-                    Dim outerK As Integer = InStr(1, deliveryform.outertext, "件表示", vbBinaryCompare)
+                If Mid(Trim(SpanElem.outerhtml), 1, Len("<span class=blackspan")) = "<SPAN class=blackspan" Then
+                    Dim outerT As Integer = InStr(1, SpanElem.outertext, "～", vbBinaryCompare)
+                    Dim outerK As Integer = InStr(1, SpanElem.outertext, "件表示", vbBinaryCompare)
 
                     ' Example: the text "21～40件表示" gives outerT 3 and outerK 6, so Left(text, 2)
                     ' parses to 21 and Mid(text, 4, 2) parses to 40. Integer.Parse throws if
                     ' either piece is not a number.
                     If outerT > 0 And outerK > 0 Then
-                        ZenkenStr = Integer.Parse(Strings.Left(deliveryform.outertext, outerT - 1))
-                        ZenkenKenHyouji = Integer.Parse(Mid(deliveryform.outertext, outerT + 1, outerK - outerT - 1))
+                        ZenkenStr = Integer.Parse(Strings.Left(SpanElem.outertext, outerT - 1))
+                        ZenkenKenHyouji = Integer.Parse(Mid(SpanElem.outertext, outerT + 1, outerK - outerT - 1))
                     End If
 
                     Exit For
@@ -71,8 +71,8 @@ Partial Public Class Form1
 
             ' Exit For sits outside the If, so only the first span in the document is tested for
             ' the "件中" suffix. A text such as "200件中" sets ZenkenKWari to 200.
-            For Each deliveryform2 In objIE.Document.GetElementsByTagName("span")
-                If Strings.Right(deliveryform2.outertext, 2) = "件中" Then ZenkenKWari = Integer.Parse(Strings.Left(deliveryform2.outertext, Len(deliveryform2.outertext) - 2))
+            For Each SpanElem2 In objIE.Document.GetElementsByTagName("span")
+                If Strings.Right(SpanElem2.outertext, 2) = "件中" Then ZenkenKWari = Integer.Parse(Strings.Left(SpanElem2.outertext, Len(SpanElem2.outertext) - 2))
                 Exit For
             Next
 
@@ -85,8 +85,8 @@ Partial Public Class Form1
             Dim ImageNumber As Byte = 0
             ' LeftSp cuts each image's markup to the length of the literal, and both sides are
             ' compared in upper case, so the letter case of the markup does not matter.
-            For Each deliveryImg In objIE.Document.GetElementsByTagName("IMG")
-                If StrConv(LeftSp(Trim(deliveryImg.outerhtml), "<IMG class=leftPic", 0), VbStrConv.Uppercase) = "<IMG CLASS=LEFTPIC" Then
+            For Each ImgElem In objIE.Document.GetElementsByTagName("IMG")
+                If StrConv(LeftSp(Trim(ImgElem.outerhtml), "<IMG class=leftPic", 0), VbStrConv.Uppercase) = "<IMG CLASS=LEFTPIC" Then
                     ImageNumber += 1
                 End If
             Next
@@ -99,11 +99,11 @@ Partial Public Class Form1
             If NaviChk = 2 Then
                 ' The match is an exact comparison of the whole link text with KeyString, and only
                 ' the first matching link is clicked.
-                For Each deliveryform3 As HtmlElement In objIE.Document.GetElementsByTagName("A")
-                    If deliveryform3.OuterText = KeyString Then
+                For Each LinkElem As HtmlElement In objIE.Document.GetElementsByTagName("A")
+                    If LinkElem.OuterText = KeyString Then
                         KaradoriCount = 0
                         LinkClicked = 1
-                        deliveryform3.InvokeMember("click")
+                        LinkElem.InvokeMember("click")
                         Exit For
                     End If
                 Next
@@ -248,17 +248,17 @@ Partial Public Class Form1
         ' click it. If no such link appears within the 60-second budget, 1 is returned.
         Do While True
 
-            For Each deliveryform6 In objIE.Document.GetElementsByTagName("A")
-                If LeftSp(Trim(deliveryform6.innerhtml), "<IMG alt=次の手順にすすむ src=", 0) = "<IMG alt=次の手順にすすむ src=" Then
+            For Each LinkElem In objIE.Document.GetElementsByTagName("A")
+                If LeftSp(Trim(LinkElem.innerhtml), "<IMG alt=次の手順にすすむ src=", 0) = "<IMG alt=次の手順にすすむ src=" Then
                     Call Logger("Id, Pw Click")
 
-                    For Each vbForm In objIE.Document.GetElementsByTagName("INPUT")
-                        With vbForm
-                            If StrConv(vbForm.GetAttribute("Type"), VbStrConv.Uppercase) = "TEXT" Then
-                                If StrConv(vbForm.Name, VbStrConv.Uppercase) = "U" Then
+                    For Each InputElem In objIE.Document.GetElementsByTagName("INPUT")
+                        With InputElem
+                            If StrConv(InputElem.GetAttribute("Type"), VbStrConv.Uppercase) = "TEXT" Then
+                                If StrConv(InputElem.Name, VbStrConv.Uppercase) = "U" Then
                                 End If
-                            ElseIf StrConv(vbForm.GetAttribute("Type"), VbStrConv.Uppercase) = "PASSWORD" Then
-                                If StrConv(vbForm.Name, VbStrConv.Uppercase) = "P" Then
+                            ElseIf StrConv(InputElem.GetAttribute("Type"), VbStrConv.Uppercase) = "PASSWORD" Then
+                                If StrConv(InputElem.Name, VbStrConv.Uppercase) = "P" Then
                                     Exit For
                                 End If
                             End If
@@ -266,7 +266,7 @@ Partial Public Class Form1
                     Next
 
                     ' The click is made on the anchor, not on the image inside it.
-                    deliveryform6.InvokeMember("click")
+                    LinkElem.InvokeMember("click")
                     naviclicked = 1
                     Exit For
                 End If
