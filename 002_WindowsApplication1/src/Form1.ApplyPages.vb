@@ -16,7 +16,7 @@ Partial Public Class Form1
         Dim PresentNFound As Byte = 0 '1: プレゼント名セクション発見
         Dim Times As String = ""
         Dim CText As String = ""
-        Dim StartPos As Integer = 0
+        Dim DdIndex As Integer = 0
         Dim TagPos As Integer
         Dim MiscFound As Byte = 0
         Dim ApplyFound As Byte = 0
@@ -79,24 +79,24 @@ Partial Public Class Form1
                         End If
                     Next
                     If PresentNFound = 1 Then
-                        StartPos = 0
-                        ' StartPos counts dd elements inside the outline list. The third one
-                        ' (StartPos 2) holds the period, which SplitDataByLetter splits at the
+                        DdIndex = 0
+                        ' DdIndex counts dd elements inside the outline list. The third one
+                        ' (DdIndex 2) holds the period, which SplitDataByLetter splits at the
                         ' wave dash into start and end.
                         For Each ApplyRegNEle In objElement.GetElementsByTagName("DL")
                             If Mid$(Trim$(ApplyRegNEle.outerhtml), _
                              3, Len("<DL class=RthPresentOutline")) = "<DL class=RthPresentOutline" Then
                                 For Each ApplyRegNEleC In ApplyRegNEle.GetElementsByTagName("dd")
-                                    If StartPos = 2 Then
+                                    If DdIndex = 2 Then
                                         Times = ApplyRegNEleC.outertext
                                         ClickLineInfo1.KaishiTime = SplitDataByLetter("From", "～", Times)
                                         ClickLineInfo1.ShuryoTime = SplitDataByLetter("To", "～", Times)
                                         PresentNFound = 2
-                                        StartPos = StartPos + 1
+                                        DdIndex = DdIndex + 1
                                         ApplyFound = 1
                                         Exit For
                                     Else
-                                        StartPos = StartPos + 1
+                                        DdIndex = DdIndex + 1
                                     End If
                                 Next
                                 ' ApplyFound is already 1 once the period is read, so the outer

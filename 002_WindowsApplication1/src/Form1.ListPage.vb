@@ -28,10 +28,10 @@ Partial Public Class Form1
         Dim FlagNextpage As Boolean
         Dim iChk As Byte = 0
         ' Start time for the 60-second limit on waiting for the result list to finish loading.
-        Dim dt1 As Date
+        Dim ListStart As Date
         Dim iCt As Integer = 0
         Dim DetailPos As Integer = 0
-        dt1 = Date.Now
+        ListStart = Date.Now
 
         Dim iStartTo As Integer = 0
         Dim icountTo As Integer = 0
@@ -227,7 +227,7 @@ Partial Public Class Form1
                     ' When the hotel count does not match the range, the page is taken as still
                     ' loading. The code waits 5 seconds, then WaitLoop with WAIT_TIME, then 2 more
                     ' seconds, and rescans. It returns 1 when WaitLoop reports failure or when 60
-                    ' seconds have passed since dt1.
+                    ' seconds have passed since ListStart.
                     If iChk = 0 Then
                         Logger("Listpage遷移空振り　二度目待ち")
                         WasteTime(5)
@@ -243,7 +243,7 @@ Partial Public Class Form1
                         ' without clicking anything.
                         Exit Do
                     End If
-                    If (Date.Now - dt1).TotalSeconds > 60 Then
+                    If (Date.Now - ListStart).TotalSeconds > 60 Then
                         Logger("Listpage遷移空振り　タイムアウト2")
                         iRetry = 1
                         Exit Do

@@ -50,15 +50,15 @@ Partial Public Class Form1
                 ' Only the first span with this class prefix is examined; Exit For leaves the loop
                 ' whether or not its text held a range.
                 If Mid(Trim(SpanElem.outerhtml), 1, Len("<span class=blackspan")) = "<SPAN class=blackspan" Then
-                    Dim outerT As Integer = InStr(1, SpanElem.outertext, "～", vbBinaryCompare)
-                    Dim outerK As Integer = InStr(1, SpanElem.outertext, "件表示", vbBinaryCompare)
+                    Dim TildePos As Integer = InStr(1, SpanElem.outertext, "～", vbBinaryCompare)
+                    Dim KenPos As Integer = InStr(1, SpanElem.outertext, "件表示", vbBinaryCompare)
 
-                    ' Example: the text "21～40件表示" gives outerT 3 and outerK 6, so Left(text, 2)
+                    ' Example: the text "21～40件表示" gives TildePos 3 and KenPos 6, so Left(text, 2)
                     ' parses to 21 and Mid(text, 4, 2) parses to 40. Integer.Parse throws if
                     ' either piece is not a number.
-                    If outerT > 0 And outerK > 0 Then
-                        ZenkenStr = Integer.Parse(Strings.Left(SpanElem.outertext, outerT - 1))
-                        ZenkenKenHyouji = Integer.Parse(Mid(SpanElem.outertext, outerT + 1, outerK - outerT - 1))
+                    If TildePos > 0 And KenPos > 0 Then
+                        ZenkenStr = Integer.Parse(Strings.Left(SpanElem.outertext, TildePos - 1))
+                        ZenkenKenHyouji = Integer.Parse(Mid(SpanElem.outertext, TildePos + 1, KenPos - TildePos - 1))
                     End If
 
                     Exit For

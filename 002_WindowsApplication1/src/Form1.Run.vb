@@ -180,7 +180,7 @@ Partial Public Class Form1
         Dim Cn As SQLiteConnection  'データベース操作変数（応募済み情報一覧に登録する）
         Dim ReadCnt As Integer   'クリック行
         Dim FirstURL As String
-        Dim MaxView As Integer = 0
+        Dim MaxHours As Integer = 0
         ' Declared with upper bound 100, so it has 101 slots, indices 0 to 100, all filled before
         ' the loop.
         Dim ClickLine(100) As ClickLineInfo
@@ -345,9 +345,9 @@ Partial Public Class Form1
 
                 If LimitHour.Text = "" Then
 
-                    MaxView = 1000
+                    MaxHours = 1000
                 Else
-                    MaxView = LimitHour.Text
+                    MaxHours = LimitHour.Text
 
                 End If
 
@@ -478,7 +478,7 @@ Partial Public Class Form1
 
                     ' Stops when elapsed hours reach the limit, e.g. LimitHour 2 and 2 h 10 min
                     ' elapsed gives 2.17 ≥ 2.
-                    If diff.TotalHours >= MaxView Then               '時間before
+                    If diff.TotalHours >= MaxHours Then              '時間before
                         Exit For
                     End If
 

@@ -128,24 +128,24 @@ Partial Public Class Form1
         Dim objTag, ObjTag2 As Object
         ' Only indexes 0 to 16 are used. The names must stay uppercase because ChooseArea compares
         ' them with the uppercased value of each input.
-        Dim myTies(20) As String
-        myTies(0) = "HOKKAIDO"
-        myTies(1) = "TOHOKU"
-        myTies(2) = "KITAKANTO"
-        myTies(3) = "METROPOLITANAREA"
-        myTies(4) = "KOSHINETSU"
-        myTies(5) = "HOKURIKU"
-        myTies(6) = "TOKAI"
-        myTies(7) = "KINKI"
-        myTies(8) = "CHUGOKU"
-        myTies(9) = "SHIKOKU"
-        myTies(10) = "KYUSHU"
-        myTies(11) = "OKINAWA"
-        myTies(12) = "KAIGAI"
-        myTies(13) = "PREMIUM"
-        myTies(14) = "ONSEN"
-        myTies(15) = "PET"
-        myTies(16) = "ON"
+        Dim AreaNames(20) As String
+        AreaNames(0) = "HOKKAIDO"
+        AreaNames(1) = "TOHOKU"
+        AreaNames(2) = "KITAKANTO"
+        AreaNames(3) = "METROPOLITANAREA"
+        AreaNames(4) = "KOSHINETSU"
+        AreaNames(5) = "HOKURIKU"
+        AreaNames(6) = "TOKAI"
+        AreaNames(7) = "KINKI"
+        AreaNames(8) = "CHUGOKU"
+        AreaNames(9) = "SHIKOKU"
+        AreaNames(10) = "KYUSHU"
+        AreaNames(11) = "OKINAWA"
+        AreaNames(12) = "KAIGAI"
+        AreaNames(13) = "PREMIUM"
+        AreaNames(14) = "ONSEN"
+        AreaNames(15) = "PET"
+        AreaNames(16) = "ON"
 
         'カテゴリにより適応範囲選択
         If Cb_Ichiran.Text = "高額商品" Then
@@ -232,23 +232,23 @@ Partial Public Class Form1
         For i = 0 To objIE.Document.Forms.count - 1
             For Each objTag In objIE.document.GetElementsByTagName("INPUT")
                 'しぼり込み
-                ChooseArea(objTag, myTies(0), Cb_HOKKAIDO)
-                ChooseArea(objTag, myTies(1), Cb_TOHOKU)
-                ChooseArea(objTag, myTies(2), Cb_KITAKANTO)
-                ChooseArea(objTag, myTies(3), Cb_METROPOLITANAREA)
-                ChooseArea(objTag, myTies(4), Cb_KOSHINETSU)
-                ChooseArea(objTag, myTies(5), Cb_HOKURIKU)
-                ChooseArea(objTag, myTies(6), Cb_TOKAI)
-                ChooseArea(objTag, myTies(7), Cb_KINKI)
-                ChooseArea(objTag, myTies(8), Cb_CHUGOKU)
-                ChooseArea(objTag, myTies(9), Cb_SHIKOKU)
-                ChooseArea(objTag, myTies(10), Cb_KYUSHU)
-                ChooseArea(objTag, myTies(11), Cb_OKINAWA)
-                ChooseArea(objTag, myTies(12), Cb_KAIGAI)
-                ChooseArea(objTag, myTies(13), Cb_PREMIUM)
-                ChooseArea(objTag, myTies(14), Cb_ONSEN)
-                ChooseArea(objTag, myTies(15), Cb_PET)
-                ChooseArea(objTag, myTies(16), Cb_ON)
+                ChooseArea(objTag, AreaNames(0), Cb_HOKKAIDO)
+                ChooseArea(objTag, AreaNames(1), Cb_TOHOKU)
+                ChooseArea(objTag, AreaNames(2), Cb_KITAKANTO)
+                ChooseArea(objTag, AreaNames(3), Cb_METROPOLITANAREA)
+                ChooseArea(objTag, AreaNames(4), Cb_KOSHINETSU)
+                ChooseArea(objTag, AreaNames(5), Cb_HOKURIKU)
+                ChooseArea(objTag, AreaNames(6), Cb_TOKAI)
+                ChooseArea(objTag, AreaNames(7), Cb_KINKI)
+                ChooseArea(objTag, AreaNames(8), Cb_CHUGOKU)
+                ChooseArea(objTag, AreaNames(9), Cb_SHIKOKU)
+                ChooseArea(objTag, AreaNames(10), Cb_KYUSHU)
+                ChooseArea(objTag, AreaNames(11), Cb_OKINAWA)
+                ChooseArea(objTag, AreaNames(12), Cb_KAIGAI)
+                ChooseArea(objTag, AreaNames(13), Cb_PREMIUM)
+                ChooseArea(objTag, AreaNames(14), Cb_ONSEN)
+                ChooseArea(objTag, AreaNames(15), Cb_PET)
+                ChooseArea(objTag, AreaNames(16), Cb_ON)
             Next
         Next
         Debug.Print("objURL2=" + objIE.Url.ToString)

@@ -381,12 +381,12 @@ Partial Public Class Form1
     Private Sub SetIdInfo(ByRef Connection)
         Connection.ConnectionString = SetConnectionString()
         Connection.Open()
-        Dim connection2 As SQLiteCommand
-        connection2 = Connection.CreateCommand()
+        Dim sqlite_command As SQLiteCommand
+        sqlite_command = Connection.CreateCommand()
 
-        connection2.CommandText = "SELECT distinct MAIL_ADDRESS FROM APPLY_DATA2 "
+        sqlite_command.CommandText = "SELECT distinct MAIL_ADDRESS FROM APPLY_DATA2 "
 
-        Dim reader2 As SQLiteDataReader = connection2.ExecuteReader()
+        Dim reader2 As SQLiteDataReader = sqlite_command.ExecuteReader()
 
         While reader2.Read()
             Dim id As [String] = reader2(0).ToString()
