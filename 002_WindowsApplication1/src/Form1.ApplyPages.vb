@@ -171,8 +171,6 @@ Partial Public Class Form1
             End If
         Loop While True
 
-        WaitedTime = Now - PFStartDate
-
         If ApplyFound = 0 And ApplyFoundC = 0 Then
             Throw New System.ApplicationException("応募一覧で選択したものが応募ページにありません")
         End If
@@ -302,8 +300,6 @@ Partial Public Class Form1
         If MiscFound = 1 Then
             Throw New System.ApplicationException("タイムアウト 応募画面２")
         End If
-
-        WaitedTime = Now - PFStartDate
 
         ' On the result page, ErrPageChk searches P elements for the duplicate-entry or generic
         ' error text. If neither is present, the value stays 0.
