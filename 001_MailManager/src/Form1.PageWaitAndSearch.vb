@@ -115,15 +115,15 @@ Partial Public Class Form1
         WasteTime(3)
     End Function
     ''' <summary>
-    ''' Polls every 10 ms, pumping messages, until hehe1 becomes 888 or WaitTime seconds pass. It
+    ''' Polls every 10 ms, pumping messages, until PageLoadState becomes 888 or WaitTime seconds pass. It
     ''' returns False only on timeout, and throws when the browser window has been closed. It then
-    ''' resets hehe1 to 0 so the next call waits for a fresh signal rather than a stale one.
+    ''' resets PageLoadState to 0 so the next call waits for a fresh signal rather than a stale one.
     ''' </summary>
     Private Function WaitLoop(ByRef objIE As Object, ByVal WaitTime As Single)
         Dim StartTime As Date = Date.Now()
         Dim blnWL As Boolean
         blnWL = True
-        Do While hehe1 <> 888 And Not objIE.IsDisposed
+        Do While PageLoadState <> 888 And Not objIE.IsDisposed
 
             Application.DoEvents()
             System.Threading.Thread.Sleep(10)
@@ -135,7 +135,7 @@ Partial Public Class Form1
         If objIE.IsDisposed Then Throw New ApplicationException("メルマガ画面が閉じられました")
         Dim Timer As TimeSpan = Date.Now() - StartTime
         System.Threading.Thread.Sleep(1000)
-        hehe1 = 0
+        PageLoadState = 0
 
         Return blnWL
     End Function

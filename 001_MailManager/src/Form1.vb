@@ -135,7 +135,7 @@ Partial Public Class Form1
     Friend WithEvents Label26 As System.Windows.Forms.Label
     Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
 
-    Public hehe1 As Integer
+    Public PageLoadState As Integer
 
     ''' <summary>
     ''' These objects are created with the form but are not added to components, so
