@@ -37,7 +37,7 @@ Partial Public Class Form1
         Do Until RecordLen = 2 Or CurrentAdr > FileSize - 256
             ' Only addresses where GetVal returns the address itself are candidates. The 4-byte
             ' step keeps the scan aligned.
-            Do Until CurrentAdr = GetVal(1, FileNum, CurrentAdr, tmpByte, 4, FileSize) Or CurrentAdr > FileSize - 256
+            Do Until CurrentAdr = GetVal(True, FileNum, CurrentAdr, tmpByte, 4, FileSize) Or CurrentAdr > FileSize - 256
                 CurrentAdr = CurrentAdr + AdrNext
             Loop
 
@@ -90,7 +90,7 @@ Partial Public Class Form1
 
         'RETURNパスフォーマット　本文等
         Do Until SearchComplete = 1 And (TrimOk = 1 And SentoNot10 = 1) Or CurrentAdr > FileSize - 256
-            Do Until CurrentAdr = GetVal(1, FileNum, CurrentAdr, tmpByte, 4, FileSize) Or CurrentAdr > FileSize - 256
+            Do Until CurrentAdr = GetVal(True, FileNum, CurrentAdr, tmpByte, 4, FileSize) Or CurrentAdr > FileSize - 256
                 CurrentAdr = CurrentAdr + 4
             Loop
 
@@ -105,7 +105,7 @@ Partial Public Class Form1
             If SearchComplete = 1 Then
                 ' A match only counts when the value after the address is 512, in addition to the
                 ' marker.
-                If GetVal(1, FileNum, CurrentAdr + 4, tmpByte, 4, FileSize) = 512 Then SentoNot10 = 1 Else SentoNot10 = 0
+                If GetVal(True, FileNum, CurrentAdr + 4, tmpByte, 4, FileSize) = 512 Then SentoNot10 = 1 Else SentoNot10 = 0
             End If
 
             ii = 0
