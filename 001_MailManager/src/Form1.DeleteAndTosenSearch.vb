@@ -18,20 +18,15 @@ Partial Public Class Form1
     Private Sub DeleteData(ByVal Cond1 As String, ByVal Cond2 As String)
         Dim Connection As New SQLiteConnection
         Dim Command As SQLiteCommand
-        Dim Adapter As SQLiteDataAdapter
-        Dim DS As DataSet
         Dim sql As String = ""
         Dim DR As SQLiteDataReader
         Dim id As String = ""
-        Dim reader As StreamReader
         Dim mailaddress As String = ""
         Dim MaildelFlag As Boolean = False
         Dim mlurl As String = ""
 
         '一覧削除数
         Dim delCt As Integer = 0
-        'ML削除数
-        Dim delCT2 As Integer = 0
         'ログ出力
         Dim encoding As System.Text.Encoding
         Dim writer As System.IO.StreamWriter
@@ -285,8 +280,6 @@ Partial Public Class Form1
         Dim id As Integer
 
         Dim MaidID As String = ""
-        Dim Title As String = ""
-        Dim Body As String = ""
         Dim Attachment As String = ""
         Dim UseNum As String = ""
         Dim PresentName1 As String = ""
@@ -420,21 +413,12 @@ Partial Public Class Form1
     Private Sub Button5_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         Dim Command As SQLiteCommand
-        Dim sql As String = ""
         Dim DR As SQLiteDataReader
-        Dim id As String = ""
         Dim mailaddress As String = ""
         Dim Connection As New SQLiteConnection
 
-        Dim Command3 As SQLiteCommand
-
-        Dim testct As Integer = 0
-
         '一覧削除数
         Dim delCt As Integer = 0
-
-        'ML削除数
-        Dim delCT2 As Integer = 0
 
         'メルマガurl
         Dim mlurl As String = ""

@@ -24,7 +24,6 @@ Partial Public Class Form1
         'SQLiteのコマンドビルダ（主にSqlDataAdapterクラスのUpdate()メソッドで使用することになるコマンドが構築される）
         Dim _Kyoufu As Boolean = True
         Dim Url As String
-        Dim UrlDir As String
         Dim i As Integer
         Dim Point1 As String = ""
         Dim Point2 As String = ""
@@ -104,8 +103,6 @@ Partial Public Class Form1
                                     ' The URL must contain ".html" after its last "/". Otherwise
                                     ' the row is skipped silently and Opt is not advanced.
                                     If CDbl(Point1) > 0 And CDbl(Point2) > 0 And CDbl(Point2) > CDbl(Point1) Then
-                                        UrlDir = Mid(Url1, Point1 + 2, Point2 - Point1 - 1)
-
                                         Url = "http://travel.rakuten.co.jp/index.html"
 
                                         ' Opens the top page and logs out first, so the login

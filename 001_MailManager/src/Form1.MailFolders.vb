@@ -40,15 +40,13 @@ Partial Public Class Form1
     End Sub
     Private Sub CreateMailFolderList(ByRef TargetCombo As System.Windows.Forms.ComboBox)
 
-        Dim AccountKey, SysMgm, AccountList, d, files, file, sys
-
-        Dim MailFolder()
+        Dim AccountKey, SysMgm, d, files, file
 
         Dim MailFolderName As String = ""
 
         Dim DefFolder As String = ""
 
-        Dim f, fl, fo
+        Dim f, fl
 
         Dim CntNonExcept As Integer = 0
 
@@ -294,36 +292,9 @@ Partial Public Class Form1
     End Sub
     Private Sub ApplyMail_Start(ByVal MLFolder As String, ByVal GaitoNashi As Boolean)
 
-        Dim i As Integer
         Dim d As Integer = FreeFile()
         Dim msgnum As Integer
-        Dim kaitoCnt As Integer
         Dim msg2 As Integer
-        Dim MailStart As String
-        Dim MsgEnd As String
-        Dim chk As Long
-        Dim BaitaiName As String
-        Dim BaitaiHoum As String
-        Dim SyouhinName As String
-        Dim Kigen As String
-        Dim Maker As String
-        Dim KigenFrom As String
-        Dim Msgcheck As String
-        Dim KigenTo As String
-        Dim DBName As String
-        Dim CNT As Integer
-        Dim Kis As Integer
-        Dim Kaiin As String
-        Dim SalesPromo As String
-        Dim Status As String
-        Dim Clef As Object
-        Dim KekkaLimit As Date
-        Dim flag As String
-        Dim pointquest As String
-        Dim dtmEnd As Date
-        Dim myDelegate As System.Windows.Forms.MethodInvoker
-        Dim TantoushaFolder As String
-        Dim MsgDate As Date
         Dim MsgAccess As Long
         Dim FinishFlg As Boolean
 
@@ -334,14 +305,12 @@ Partial Public Class Form1
 
         Dim ShopName As String
         Dim RefereeDate As String
-        Dim GaitoMailCnt As Integer
 
         Dim PresentName As String
         Dim UketsukeNo As String
         Dim stwFileStream As StreamWriter
 
 
-        Dim strTargetDir As String
         Dim flgin As Boolean
 
         Dim strTargetMlFolder As String = ""
@@ -393,14 +362,11 @@ Partial Public Class Form1
             ConConc.Open()
 
 
-            Dim ID As String = ""
-
             '--------------------------------------------------------------------
 
             FinishFlg = False
 
             MsgAccess = 0
-            Dim FolderPass As String
 
             msgnum = StartMailMsgAccess(d, MsgAccess, MLFolder, strTargetMlFolder, flgin)
             msg2 = msgnum
@@ -462,12 +428,10 @@ Partial Public Class Form1
                     FinishFlg = True
                 End If
 
-                CNT = msgnum
                 FirstCnt = FirstCnt + 1
 
 
             Loop
-            Dim fs As FileStream
 
 
             FileClose(2)
@@ -511,7 +475,6 @@ Partial Public Class Form1
     Private Function ChkMailer()
 
         Dim strMail As String = ""
-        Dim strMlFolderCondition As String = ""
         Dim InstalledMailer As String = ""
 
         Const keyPath As String = "SOFTWARE\Clients\Mail"

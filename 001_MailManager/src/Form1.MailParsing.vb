@@ -48,10 +48,7 @@ Partial Public Class Form1
         Dim Ret As String
         Dim StartPos As Integer
         Dim EndPos As Integer
-        Dim StartPos2 As Integer
         Ret = ""
-        StartPos = -1
-        StartPos2 = 1
         StartPos = InStr(1, MailBody, KeyString1)
         If StartPos > 0 Then
             EndPos = InStr(StartPos + Len(KeyString1), MailBody, KeyString2)
@@ -239,17 +236,14 @@ Partial Public Class Form1
     ''' </summary>
     Private Function GetOneMsg(ByRef CurrentAdr As Integer, ByRef FileNum As Integer, ByVal NumOfBlock As Integer, ByRef FileSize As Long)
         Dim MailBody(511) As Byte
-        Dim MailMsg(2000) As Byte
         Dim TmpArray2(0) As Byte
         Dim BlockNo As Integer
-        Dim RecBlock As Long
         Dim MailMsg2 As String
         Dim TmpString As String
         Dim EndFlag As Integer
         Dim StartPos As Integer
         Dim Endpos As Integer
 
-        RecBlock = CurrentAdr
         TmpString = ""
         MailMsg2 = ""
         EndFlag = 0

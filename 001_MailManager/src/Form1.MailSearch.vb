@@ -15,18 +15,15 @@ Partial Public Class Form1
     Private Function StartMailMsgAccess(ByRef FileNum As Integer, ByRef FileSize As Long, _
                                            ByVal MailFolder As String, ByVal FilePath As String, _
                                             ByRef IsDataEmpty As Boolean)
-        Dim tmpByteArray(20) As Byte
         Dim CurrentAdr As Integer
         Dim RecordLen As Integer
         Dim Fi As System.IO.FileInfo
         Dim AdrNext As Integer = 4
-        Dim FileLen As Long
         Dim ii As Integer
         Dim tmpByte(20) As Byte
 
         Fi = New System.IO.FileInfo(FilePath & MailFolder & ".dbx")
         FileSize = Fi.Length
-        FileLen = Fi.Length
         FileOpen(FileNum, FilePath & MailFolder & ".dbx", OpenMode.Random, OpenAccess.Default, OpenShare.Default, 1)
         ' The scan starts at &HEAD0 + 4, which is 60112 + 4 = 60116.
         CurrentAdr = &HEAD0
@@ -76,13 +73,11 @@ Partial Public Class Form1
     ''' means too few bytes remain to read the marker.
     ''' </summary>
     Private Function GetSentoOfMsg(ByRef FileNum As Integer, ByVal CurrentAdr As Integer, ByRef FileSize As Long)
-        Dim RecordLen As Integer
         Dim SearchComplete As Byte
         Dim SentoNot10 As Byte
         Dim TrimOk As Byte
         Dim ii As Integer
         Dim tmpByte(20) As Byte    '文字列格納バッファ
-        RecordLen = 0 '経過バイト数（暫定）
         SearchComplete = 0
         SentoNot10 = 0
         TrimOk = 0
@@ -246,7 +241,6 @@ FileClose1:
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim dr As SQLiteDataReader
         Dim ML_Mailaddress As String = ""
-        Dim Temp As String = ""
 
         Me.MaximizeBox = Not Me.MaximizeBox
 
@@ -402,14 +396,8 @@ BreakHere:
         Dim MailBody As String
         Dim MailAddress As String = ""
         Dim SMTPServer As Boolean = False
-        Dim Tempcnt As Integer
-        Dim i As Integer
-        Dim test2 As String = ""
-        Dim Applydate As String = ""
         Dim FilePathTemp As String = ""
         Dim MailArrivalDate As String = ""
-        Dim MailArrivalDateTemp1 As String = ""
-        Dim MailArrivalDateTemp2 As String = ""
         Dim DateFromStr1 As DateTime
         Dim strDateFromSeek As String = ""
         Dim MsgOutput As String = ""
@@ -435,7 +423,6 @@ BreakHere:
             CurrentAdr = StartMailMsgAccess(FileNum, FileSize, Combo_ML_Folder3.Text, FilePathTemp, ExistMember)
             MsgStartAdr = CurrentAdr
 
-            i = 1
             Do Until QuitExcecute
                 Try
                     ' DoEvents lets a cancel click and UI updates run during this UI-thread loop.
@@ -467,8 +454,6 @@ BreakHere:
                     CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
                     MsgStartAdr = CurrentAdr
                     If CurrentAdr = 0 Or CurrentAdr > FileSize - 256 Then QuitExcecute = True
-                    Tempcnt = CurrentAdr
-                    i = i + 1
 
                     ' A message with no arrival date is never listed.
                     If Not MailArrivalDate = "" Then
@@ -526,16 +511,13 @@ TheLast:
     ''' </summary>
     Private Function PrintQuotable(ByRef OriginalData As String)
         Dim AddNextLine As Boolean
-        Dim UTF8Name1 As String = ""
         Dim UTF8Name2 As String = ""
         Dim MsgSpaceEnd As Integer
         Dim UTF8NameByte() As Byte
-        Dim UTF8Address As String = ""
         Dim UTF8Body As String = ""
         Dim CharSpaceStart As Integer = 1
         Dim MsgSpaceStart As Integer = 1
         Dim NextLineConnect As Boolean = False
-        Dim sizeOfUTF8NameByte As Integer = 0
         Dim result2() As Byte
 
         AddNextLine = False
@@ -600,8 +582,6 @@ TheLast:
         Dim MailTitle As String
         Dim MailBody As String
         Dim ExistMember As Boolean = False
-        Dim Tempcnt As Integer
-        Dim test2 As String = ""
         Dim ProductNameCnf As String
         Dim TestLabel As String = ""
         Dim TestFlag As Byte = 0
@@ -660,7 +640,6 @@ TheLast:
                 MsgStartAdr = CurrentAdr
 
                 If CurrentAdr = 0 Or CurrentAdr > FileSize - 256 Then ExitLoop = True
-                Tempcnt = CurrentAdr
                 i = i + 1
             Loop
 

@@ -133,7 +133,6 @@ Partial Public Class Form1
             End If
         Loop
         If objIE.IsDisposed Then Throw New ApplicationException("メルマガ画面が閉じられました")
-        Dim Timer As TimeSpan = Date.Now() - StartTime
         System.Threading.Thread.Sleep(1000)
         PageLoadState = 0
 
@@ -147,7 +146,6 @@ Partial Public Class Form1
     Private Sub WasteTime(ByVal ttw As Double) 'ttwは秒数
         Dim waitTiming As Date = New DateTime() 'これがないと記述できない（理由：Uninitiated variable）
         waitTiming = DateTime.Now
-        Dim waiteTimingNum As Double = waitTiming.ToOADate
         While waitTiming.AddSeconds(ttw) > DateTime.Now
             Application.DoEvents()
         End While
@@ -159,11 +157,8 @@ Partial Public Class Form1
     ''' </summary>
     Private Function LeftSp(ByVal Str1 As String, ByVal Str2 As String, ByVal AdjustValue As Integer)
         Dim LeftLen As Integer
-        Dim SpFonts As System.Text.Encoding
 
         If Len(Str1) <= 0 Or Len(Str2) + AdjustValue < 0 Then
-            SpFonts = System.Text.Encoding.GetEncoding("Shift_JIS")
-
             If Len(Str2) + AdjustValue <= 0 Then
                 LeftLen = 0
             End If

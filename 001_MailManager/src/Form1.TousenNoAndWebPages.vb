@@ -237,9 +237,6 @@ Partial Public Class Form1
         Dim sStatus As String
         Dim tsTimeElapsed As TimeSpan
 
-        Dim i As Integer
-
-        i = 0
         IDInputPageEncounteredErr = True 'At first loop taking place always and always comes back to loop start
         CommandExe = 0
         ReturnVal = 0
