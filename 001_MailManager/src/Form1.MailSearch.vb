@@ -74,17 +74,17 @@ Partial Public Class Form1
     ''' </summary>
     Private Function GetSentoOfMsg(ByRef FileNum As Integer, ByVal CurrentAdr As Integer, ByRef FileSize As Long)
         Dim SearchComplete As Byte
-        Dim SentoNot10 As Byte
-        Dim TrimOk As Byte
+        Dim BlockSizeIs512 As Byte
+        Dim MarkerFound As Byte
         Dim ii As Integer
         Dim tmpByte(20) As Byte    '文字列格納バッファ
         SearchComplete = 0
-        SentoNot10 = 0
-        TrimOk = 0
+        BlockSizeIs512 = 0
+        MarkerFound = 0
         CurrentAdr = CurrentAdr + 4
 
         'RETURNパスフォーマット　本文等
-        Do Until SearchComplete = 1 And (TrimOk = 1 And SentoNot10 = 1) Or CurrentAdr > FileSize - 256
+        Do Until SearchComplete = 1 And (MarkerFound = 1 And BlockSizeIs512 = 1) Or CurrentAdr > FileSize - 256
             Do Until CurrentAdr = GetVal(True, FileNum, CurrentAdr, tmpByte, 4, FileSize) Or CurrentAdr > FileSize - 256
                 CurrentAdr = CurrentAdr + 4
             Loop
@@ -100,7 +100,7 @@ Partial Public Class Form1
             If SearchComplete = 1 Then
                 ' A match only counts when the value after the address is 512, in addition to the
                 ' marker.
-                If GetVal(True, FileNum, CurrentAdr + 4, tmpByte, 4, FileSize) = 512 Then SentoNot10 = 1 Else SentoNot10 = 0
+                If GetVal(True, FileNum, CurrentAdr + 4, tmpByte, 4, FileSize) = 512 Then BlockSizeIs512 = 1 Else BlockSizeIs512 = 0
             End If
 
             ii = 0
@@ -111,10 +111,10 @@ Partial Public Class Form1
 
             If SearchComplete = 1 Then
                 If tmpByte(0) = 82 And tmpByte(1) = 101 And tmpByte(2) = 116 And tmpByte(3) = 117 And tmpByte(4) = 114 And tmpByte(5) = 110 And tmpByte(6) = 45 And tmpByte(7) = 80 And tmpByte(8) = 97 And tmpByte(9) = 116 And tmpByte(10) = 104 And tmpByte(11) = 58 Then
-                    TrimOk = 1
-                    If SentoNot10 = 0 Then CurrentAdr = CurrentAdr + 4
+                    MarkerFound = 1
+                    If BlockSizeIs512 = 0 Then CurrentAdr = CurrentAdr + 4
                 Else
-                    TrimOk = 0
+                    MarkerFound = 0
                     CurrentAdr = CurrentAdr + 4
                 End If
             Else
@@ -125,7 +125,7 @@ Partial Public Class Form1
 
 FileClose1:
         ' A marker match without the 512 value is passed over; only the last one is logged here.
-        If SearchComplete = 1 And TrimOk = 1 And Not SentoNot10 = 1 Then Debug.Print("bad")
+        If SearchComplete = 1 And MarkerFound = 1 And Not BlockSizeIs512 = 1 Then Debug.Print("bad")
 
         Return CurrentAdr
     End Function
@@ -220,7 +220,7 @@ FileClose1:
     Private Sub Form1_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Leave
     End Sub
 
-    Private Sub Form1_closing(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load_1(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
     End Sub
 
@@ -407,7 +407,7 @@ BreakHere:
         TosenMailChk.Text = "0"
         Timer1.Interval = 1000
         Timer1.Enabled = True
-        Dim TestFlag As Byte = 0
+        Dim MsgRead As Byte = 0
         Try
             FilePathTemp = System.AppDomain.CurrentDomain.BaseDirectory
 
@@ -448,7 +448,7 @@ BreakHere:
                     ' The "…" is counted in the size check below. A 300-character body becomes 301
                     ' characters and fails a limit of 300.
                     MailBody = MailBody & "…"
-                    TestFlag = 1
+                    MsgRead = 1
                     ' The search for the next record begins 12 bytes past the previous start
                     ' address.
                     CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
@@ -479,9 +479,9 @@ TheLast:
             FileClose(handle1)
             Dim handle() As Integer = {FileNum}
             FileClose(handle)
-            ' TestFlag becomes 1 once any message has been read, not when one matches. This box
+            ' MsgRead becomes 1 once any message has been read, not when one matches. This box
             ' only appears if the loop ended before the first message was read.
-            If TestFlag = 0 Then
+            If MsgRead = 0 Then
                 If MsgOutput = "" Then MsgOutput = "該当メールはありませんでした"
                 MsgBox(MsgOutput)
             End If
@@ -511,10 +511,10 @@ TheLast:
     ''' </summary>
     Private Function PrintQuotable(ByRef OriginalData As String)
         Dim AddNextLine As Boolean
-        Dim UTF8Name2 As String = ""
+        Dim JisText As String = ""
         Dim MsgSpaceEnd As Integer
-        Dim UTF8NameByte() As Byte
-        Dim UTF8Body As String = ""
+        Dim JisBytes() As Byte
+        Dim DecodedText As String = ""
         Dim CharSpaceStart As Integer = 1
         Dim MsgSpaceStart As Integer = 1
         Dim NextLineConnect As Boolean = False
@@ -538,23 +538,23 @@ TheLast:
                 If MsgSpaceStart > 0 And CharSpaceStart > 0 Then
                     ' Example: for "=1B$BXY=1B(B" at position 1, MsgSpaceStart is 1 and
                     ' CharSpaceStart is 8. Mid(6, 2) then gives "XY".
-                    UTF8Name2 = Mid(OriginalData, MsgSpaceStart + 5, CharSpaceStart - (MsgSpaceStart + 5))
-                    UTF8NameByte = System.Text.Encoding.ASCII.GetBytes(UTF8Name2)
+                    JisText = Mid(OriginalData, MsgSpaceStart + 5, CharSpaceStart - (MsgSpaceStart + 5))
+                    JisBytes = System.Text.Encoding.ASCII.GetBytes(JisText)
                     ' An upper bound of Length + 5 gives 3 lead bytes, the data, and 3 trail
                     ' bytes.
-                    ReDim result2(UTF8NameByte.Length + 5)
+                    ReDim result2(JisBytes.Length + 5)
                     result2(0) = 27 '&H1B
                     result2(1) = 36 '&H24
                     result2(2) = 66 '&H42
-                    System.Array.Copy(UTF8NameByte, 0, result2, 3, UTF8NameByte.Length)
-                    result2(UTF8NameByte.Length + 3) = 27 '&H1B
-                    result2(UTF8NameByte.Length + 4) = 40 '&H28
-                    result2(UTF8NameByte.Length + 5) = 66 '&H42
+                    System.Array.Copy(JisBytes, 0, result2, 3, JisBytes.Length)
+                    result2(JisBytes.Length + 3) = 27 '&H1B
+                    result2(JisBytes.Length + 4) = 40 '&H28
+                    result2(JisBytes.Length + 5) = 66 '&H42
 
                     If NextLineConnect Then
-                        UTF8Body = UTF8Body & vbCrLf & System.Text.Encoding.GetEncoding(50220).GetString(result2)
+                        DecodedText = DecodedText & vbCrLf & System.Text.Encoding.GetEncoding(50220).GetString(result2)
                     Else
-                        UTF8Body = UTF8Body & System.Text.Encoding.GetEncoding(50220).GetString(result2)
+                        DecodedText = DecodedText & System.Text.Encoding.GetEncoding(50220).GetString(result2)
                     End If
 
                     ' A line break at the end of one span is emitted before the next span, not
@@ -566,7 +566,7 @@ TheLast:
             Loop
         Catch ex As Exception
         End Try
-        Return UTF8Body
+        Return DecodedText
     End Function
 
     ''' <summary>
@@ -583,8 +583,8 @@ TheLast:
         Dim MailBody As String
         Dim ExistMember As Boolean = False
         Dim ProductNameCnf As String
-        Dim TestLabel As String = ""
-        Dim TestFlag As Byte = 0
+        Dim NoticeText As String = ""
+        Dim ProductMatched As Byte = 0
         Dim i As Integer
 
         TosenMailChk.Text = "0"
@@ -622,16 +622,16 @@ TheLast:
                         ProductNameCnf = Microsoft.VisualBasic.Left(PnConf, Len(ProductNameCnf)) Or _
                         StrConv(Microsoft.VisualBasic.Left(ProductNameCnf, Len(Pn2)), VbStrConv.Wide, 0) = StrConv(Pn2, VbStrConv.Wide, 0) Then
                         Debug.Print("aa")
-                        TestFlag = 1
+                        ProductMatched = 1
 
                         If InStr(MailBody, "本メールはお客様からお送りいただいた情報が、楽天市場のサーバに到達した") > 0 Then
                             ' Keeps the text from that sentence to the end. For example, with a
                             ' 100-character body and the sentence at 40, this takes the last 61
                             ' characters.
-                            TestLabel = Microsoft.VisualBasic.Right(MailBody, Len(MailBody) - InStr(MailBody, "本メールはお客様からお送りいただいた情報が、楽天市場のサーバに到達した") + 1)
-                            Debug.Print(TestLabel)
+                            NoticeText = Microsoft.VisualBasic.Right(MailBody, Len(MailBody) - InStr(MailBody, "本メールはお客様からお送りいただいた情報が、楽天市場のサーバに到達した") + 1)
+                            Debug.Print(NoticeText)
                             MailContent1.Show()
-                            MailContent1.TextBox1.Text = TestLabel
+                            MailContent1.TextBox1.Text = NoticeText
                         End If
                     End If
                 End If
@@ -648,8 +648,8 @@ TheLast:
             Dim handle() As Integer = {FileNum}
             FileClose(handle)
             Debug.Print("done")
-            ' Here TestFlag is set only on a product match.
-            If TestFlag = 0 Then MsgBox("該当メールはありませんでした")
+            ' Here ProductMatched is set only on a product match.
+            If ProductMatched = 0 Then MsgBox("該当メールはありませんでした")
         Catch ex As Exception
             FileClose(FileNum)
             File.Delete(System.AppDomain.CurrentDomain.BaseDirectory & Combo_ML_Folder3.Text & ".dbx")
