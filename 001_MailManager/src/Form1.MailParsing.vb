@@ -60,35 +60,35 @@ Partial Public Class Form1
     End Function
 
     Private Function GetMailArrivalDate(ByRef MailMsg As String)
-        Dim TodayStr As String
+        Dim DateStr As String
         Dim EndAdr As Integer
         Dim StartAdr As Integer
         Dim StrSep(10) As String
         Dim DateTimeValue As DateTime
         Dim i As Byte
 
-        TodayStr = ""
+        DateStr = ""
         StartAdr = InStr(1, MailMsg, "Date: ")
         If StartAdr > 0 Then
             EndAdr = InStr(StartAdr, MailMsg, vbNewLine)
             If EndAdr > 0 Then
-                TodayStr = Mid(MailMsg, StartAdr + 6, EndAdr - (StartAdr + 6))
-                StrSep = TodayStr.Split(" "c)
-                TodayStr = ""
+                DateStr = Mid(MailMsg, StartAdr + 6, EndAdr - (StartAdr + 6))
+                StrSep = DateStr.Split(" "c)
+                DateStr = ""
                 ' Only the first five space-separated fields (or all, if fewer) are kept, so anything
                 ' after them, such as a trailing zone comment, is dropped before parsing.
                 For i = 0 To Math.Min(4, UBound(StrSep))
-                    TodayStr = TodayStr & " " & StrSep(i)
+                    DateStr = DateStr & " " & StrSep(i)
                 Next i
-                TodayStr = GetDecode(TodayStr)
-                If TodayStr <> "" Then
+                DateStr = GetDecode(DateStr)
+                If DateStr <> "" Then
                     ' A date that cannot be parsed raises ApplicationException, so callers must
                     ' catch it. The result is formatted as yyyy-MM-dd HH:mm:ss, which sorts
                     ' correctly as text.
                     Try
-                        DateTimeValue = Date.Parse(TodayStr)
-                        TodayStr = DateTimeValue.ToString("yyyy-MM-dd HH:mm:ss")
-                        Debug.Print(TodayStr)
+                        DateTimeValue = Date.Parse(DateStr)
+                        DateStr = DateTimeValue.ToString("yyyy-MM-dd HH:mm:ss")
+                        Debug.Print(DateStr)
                     Catch ex As Exception
                         Throw New ApplicationException("メール内日付データに誤りがあります")
                     End Try
@@ -97,7 +97,7 @@ Partial Public Class Form1
             End If
         End If
 
-        Return TodayStr
+        Return DateStr
     End Function
 
     ''' <summary>
@@ -106,17 +106,17 @@ Partial Public Class Form1
     ''' </summary>
     Private Function GetSMTPServer(ByRef MailMsg As String, ByVal SMTPServer As String)
         Dim retBool As Boolean, StartPos As Integer, StartPos2 As Integer, EndPos2 As Integer
-        Dim RetString As String
+        Dim ReceivedFrom As String
         retBool = False
         StartPos2 = 1
-        RetString = ""
+        ReceivedFrom = ""
         Do
             StartPos = InStr(StartPos2, MailMsg, vbNewLine & "Received: from ")
             If StartPos > 0 Then
                 EndPos2 = InStr(StartPos + Len(vbNewLine & "Received: from "), MailMsg, vbNewLine)
                 If EndPos2 - (StartPos + Len(vbNewLine & "Received: from ")) > 0 Then
-                    RetString = Mid(MailMsg, StartPos + Len(vbNewLine & "Received: from "), EndPos2 - (StartPos + Len(vbNewLine & "Received: from ")))
-                    If InStr(1, RetString, SMTPServer) > 0 Then
+                    ReceivedFrom = Mid(MailMsg, StartPos + Len(vbNewLine & "Received: from "), EndPos2 - (StartPos + Len(vbNewLine & "Received: from ")))
+                    If InStr(1, ReceivedFrom, SMTPServer) > 0 Then
                         retBool = True
                         Exit Do
                     End If
