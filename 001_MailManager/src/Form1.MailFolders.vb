@@ -292,14 +292,14 @@ Partial Public Class Form1
     End Sub
     Private Sub ApplyMail_Start(ByVal MLFolder As String, ByVal GaitoNashi As Boolean)
 
-        Dim d As Integer = FreeFile()
-        Dim msgnum As Integer
-        Dim msg2 As Integer
-        Dim MsgAccess As Long
+        Dim FileNum As Integer = FreeFile()
+        Dim CurrentAdr As Integer
+        Dim MsgStartAdr As Integer
+        Dim FileSize As Long
         Dim FinishFlg As Boolean
 
         Dim FirstCnt As Integer
-        Dim DateMsg As String
+        Dim MailMsg As String
         Dim Title As String
         Dim Body As String
 
@@ -311,10 +311,10 @@ Partial Public Class Form1
         Dim stwFileStream As StreamWriter
 
 
-        Dim flgin As Boolean
+        Dim IsDataEmpty As Boolean
 
         Dim strTargetMlFolder As String = ""
-        flgin = False
+        IsDataEmpty = False
 
 
         Dim ConConc = New SQLiteConnection
@@ -366,10 +366,10 @@ Partial Public Class Form1
 
             FinishFlg = False
 
-            MsgAccess = 0
+            FileSize = 0
 
-            msgnum = StartMailMsgAccess(d, MsgAccess, MLFolder, strTargetMlFolder, flgin)
-            msg2 = msgnum
+            CurrentAdr = StartMailMsgAccess(FileNum, FileSize, MLFolder, strTargetMlFolder, IsDataEmpty)
+            MsgStartAdr = CurrentAdr
             FirstCnt = 1
 
             ' AplyMailChk is a stop flag set to "1" by the stop buttons. DoEvents lets those
@@ -381,12 +381,12 @@ Partial Public Class Form1
                     FinishFlg = True
                 End If
 
-                DateMsg = GetOneMsg(msgnum, d, 10, MsgAccess)
-                Title = GetTitle(DateMsg)
+                MailMsg = GetOneMsg(CurrentAdr, FileNum, 10, FileSize)
+                Title = GetTitle(MailMsg)
 
                 Debug.Print(FirstCnt & " mail title=" & Title)
 
-                Body = GetBody(DateMsg)
+                Body = GetBody(MailMsg)
 
                 If Title = "【楽天市場】プレゼント応募ご確認" Then
 
@@ -416,15 +416,15 @@ Partial Public Class Form1
                 End If
                 System.Windows.Forms.Application.DoEvents()
 
-                msgnum = GetSentoOfMsg(d, msg2 + 12, MsgAccess)
-                msg2 = msgnum
+                CurrentAdr = GetSentoOfMsg(FileNum, MsgStartAdr + 12, FileSize)
+                MsgStartAdr = CurrentAdr
 
-                ' The scan ends when the next position reaches MsgAccess, or is 0.
-                If msgnum >= MsgAccess Then
+                ' The scan ends when the next position reaches FileSize, or is 0.
+                If CurrentAdr >= FileSize Then
                     FinishFlg = True
 
                 End If
-                If msgnum = 0 Then
+                If CurrentAdr = 0 Then
                     FinishFlg = True
                 End If
 
@@ -435,8 +435,8 @@ Partial Public Class Form1
 
 
             FileClose(2)
-            ' d is the file number from FreeFile above.
-            FileClose(d)
+            ' FileNum is the file number from FreeFile above.
+            FileClose(FileNum)
 
             Debug.Print("done")
             ConConc.Close()
@@ -456,7 +456,7 @@ Partial Public Class Form1
             ' Nothing is logged for a failed scan; the log, the database and the folder copy are closed.
             If stwFileStream IsNot Nothing Then stwFileStream.Close()
             ConConc.Close()
-            FileClose(d)
+            FileClose(FileNum)
             MsgBox("エラーが発生しました")
             Rect_DateTimePicker1.Visible = True
             Rect_DateTimePicker2.Visible = True
