@@ -533,9 +533,9 @@ Partial Public Class Form1
 
     Private Sub LogDest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        Dim nw1 As Object
+        Dim wsn As Object
         ' The WScript.Network COM object supplies the user name for the starting folder.
-        nw1 = CreateObject("WScript.Network")
+        wsn = CreateObject("WScript.Network")
 
         Dim sfdi As New SaveFileDialog
 
@@ -544,7 +544,7 @@ Partial Public Class Form1
             'デフォルトのファイル名を指定する
             sfdi.FileName = "Junkai.log"
             'デフォルトでユーザーのフォルダを表示するようにする
-            sfdi.InitialDirectory = "C:\Documents and Settings\" & nw1.UserName
+            sfdi.InitialDirectory = "C:\Documents and Settings\" & wsn.UserName
             '[ファイルの種類]に表示される選択肢を指定する
             sfdi.Filter = "logファイル(*.log)|*.log"
             'デフォルトの選択肢を[logファイル]にする

@@ -46,7 +46,7 @@ Partial Public Class Form1
 
         Dim DefFolder As String = ""
 
-        Dim f, fl
+        Dim fso, wsn
 
         Dim CntNonExcept As Integer = 0
 
@@ -73,9 +73,9 @@ Partial Public Class Form1
         End If
         '--------------------------------------------------------------------
 
-        f = CreateObject("Scripting.FileSystemObject")
+        fso = CreateObject("Scripting.FileSystemObject")
 
-        fl = CreateObject("WScript.Network")
+        wsn = CreateObject("WScript.Network")
 
         'レジストリアクセス
         '****************************CURRENT　USER**************************
@@ -101,7 +101,7 @@ Partial Public Class Form1
             Next
         End If
 
-        Dim OEFolder = "C:\Documents and Settings\" & fl.UserName & "\Local Settings\Application Data\Identities\" & MailFolderName & "\Microsoft\Outlook Express\"
+        Dim OEFolder = "C:\Documents and Settings\" & wsn.UserName & "\Local Settings\Application Data\Identities\" & MailFolderName & "\Microsoft\Outlook Express\"
 
         LabelForInfo1.Text = OEFolder
 
@@ -111,7 +111,7 @@ Partial Public Class Form1
         If System.IO.Directory.Exists(OEFolder) = True Then
             Lamp1.Visible = True
 
-            files = f.GetFolder(OEFolder).Files
+            files = fso.GetFolder(OEFolder).Files
 
 
             CntNonExcept = 0
