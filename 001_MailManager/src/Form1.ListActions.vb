@@ -14,7 +14,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ML_OnOff(ByVal OnOrOff As String)
         Dim Url1 As String
-        Dim HotelId As String
+        Dim LoginId As String
         Dim ErrMessage As String = ""
         ' Builder is never used again, but creating it gives Adapter the generated insert, update
         ' and delete commands that Adapter.Update needs.
@@ -22,20 +22,20 @@ Partial Public Class Form1
         Dim Builder As New SQLiteCommandBuilder(Adapter)
 
         'SQLiteのコマンドビルダ（主にSqlDataAdapterクラスのUpdate()メソッドで使用することになるコマンドが構築される）
-        Dim _Kyoufu As Boolean = True
+        Dim SingleId As Boolean = True
         Dim Url As String
         Dim i As Integer
         Dim Point1 As String = ""
         Dim Point2 As String = ""
         Dim strMode As String = ""
-        Dim Url2 As String = ""
+        Dim ProgressTitle As String = ""
 
         If OnOrOff = "Start" Then
             strMode = " メールマガジン購読を開始します"
-            Url2 = "メルマガ購読申込中…"
+            ProgressTitle = "メルマガ購読申込中…"
         Else
             strMode = " メールマガジン購読を停止します"
-            Url2 = "メルマガ購読停止中…"
+            ProgressTitle = "メルマガ購読停止中…"
         End If
 
         If MsgBoxResult.Yes = MsgBox(strMode, MsgBoxStyle.YesNo, "メルマガ申込/解除") Then
@@ -47,14 +47,14 @@ Partial Public Class Form1
                 ' check passes.
                 For i = 0 To DataGridView1.RowCount - 1
                     If i > 0 And rec <> DataGridView1.Item(7, i).Value Then
-                        _Kyoufu = False
+                        SingleId = False
                         MsgBox("一覧内に２つ以上の楽天ID(メールアドレス)がある場合は登録/解除できません")
 
                         Exit For
                     End If
                     rec = DataGridView1.Item(7, i).Value
                 Next
-                If _Kyoufu = True Then
+                If SingleId = True Then
 
                     ' InputBox returns "" on Cancel, so nothing is done. Passwords longer than 15
                     ' characters are rejected before any page is opened.
@@ -86,16 +86,16 @@ Partial Public Class Form1
                                 If DataGridView1.Item(0, i).Value = True Then
 
                                     Url1 = DataGridView1.Item(6, i).Value
-                                    HotelId = DataGridView1.Item(7, i).Value
+                                    LoginId = DataGridView1.Item(7, i).Value
                                     ' A row with no URL or ID stops the whole run here. Rows after
                                     ' it are not processed.
-                                    If HotelId = "" Or Url1 = "" Then
+                                    If LoginId = "" Or Url1 = "" Then
                                         MsgBox("ショップURLかメールアドレスが登録されていません")
                                         ErrMessage = "fail"
                                         GoTo ML_OnOff_Exit
                                     End If
                                     'フォームのテキストを更新
-                                    WebBrowser1.Text = Url2 + CStr(Opt) + "件目"
+                                    WebBrowser1.Text = ProgressTitle + CStr(Opt) + "件目"
                                     Debug.Print("URL=" & DataGridView1.Item(6, i).Value)
 
                                     Point1 = Url1.LastIndexOf("/")
@@ -129,7 +129,7 @@ Partial Public Class Form1
 
 
                                         KensakuResult = 0
-                                        KensakuResult = SetDataToFormTravel(WebBrowser2, HotelId, Pass)
+                                        KensakuResult = SetDataToFormTravel(WebBrowser2, LoginId, Pass)
 
 
                                         ' A login error is thrown on purpose; the Catch below
@@ -147,7 +147,7 @@ Partial Public Class Form1
 
                                             'メルマガ申し込み/解除処理
 
-                                            MlForm = GetMLPage2(HotelId, WebBrowser2, OnOrOff)
+                                            MlForm = GetMLPage2(LoginId, WebBrowser2, OnOrOff)
 
                                             ' MlForm is a Byte, so it is 0 for success or 1 and up
                                             ' for failure. On failure the row is marked "失敗" and
@@ -259,28 +259,28 @@ ML_OnOff_Exit:
     ''' logout link was found.
     ''' </summary>
     Private Function LogOut(ByRef ObjIE)
-        Dim Score As Byte
-        Dim Span
-        Dim Objtag
+        Dim Clicked As Byte
+        Dim DivTag
+        Dim objTag
 
-        Score = 0
-        For Each Span In ObjIE.Document.GetElementsByTagName("DIV")
-            If Mid(Trim(Span.outerhtml), 3, Len("<DIV class=message")) = "<DIV class=message" Then
+        Clicked = 0
+        For Each DivTag In ObjIE.Document.GetElementsByTagName("DIV")
+            If Mid(Trim(DivTag.outerhtml), 3, Len("<DIV class=message")) = "<DIV class=message" Then
                 ' ログアウトをクリック
-                For Each Objtag In Span.GetElementsByTagName("A")
-                    If Strings.Left(Objtag.OuterText, 5) = "ログアウト" Then
-                        Score = 1
-                        Objtag.InvokeMember("click")
+                For Each objTag In DivTag.GetElementsByTagName("A")
+                    If Strings.Left(objTag.OuterText, 5) = "ログアウト" Then
+                        Clicked = 1
+                        objTag.InvokeMember("click")
                         Exit For
                     End If
                 Next
-                If Score = 1 Then
+                If Clicked = 1 Then
                     Exit For
                 End If
             End If
         Next
 
-        If Score = 1 Then
+        If Clicked = 1 Then
             WasteTime(1)
             ' The WaitLoop result is ignored; the 3-unit wait after it runs either way.
             If WaitLoop(ObjIE, 120) = False Then
@@ -379,7 +379,7 @@ ML_OnOff_Exit:
 
 
         Dim sfd As New SaveFileDialog()
-        Dim d As Integer
+        Dim ColCount As Integer
         Dim encSjis As System.Text.Encoding
         Dim s As String
         Dim i As Integer
@@ -427,9 +427,9 @@ ML_OnOff_Exit:
                 'Shift JISで書き込む。デフォルトのエンコーディングは、UTF-8
 
                 '１行目
-                d = DataGridView1.ColumnCount
-                ' y2 is the index of the last column, so no comma is written after the last field.
-                Dim y2 As Integer = d - 1
+                ColCount = DataGridView1.ColumnCount
+                ' LastCol is the index of the last column, so no comma is written after the last field.
+                Dim LastCol As Integer = ColCount - 1
                 ' The header names the 12 query columns. Data rows have ColumnCount - 1 fields,
                 ' skipping the tick column.
                 sw.Write(" ID,")
@@ -454,7 +454,7 @@ ML_OnOff_Exit:
                     ' Only ticked rows are exported.
                     If rw.Cells(0).Value = True Then
 
-                        For i = 1 To d - 1
+                        For i = 1 To ColCount - 1
                             ' DBNull cells are written as empty fields.
                             If TypeOf rw.Cells(i).Value Is System.DBNull Then
                                 Debug.Print("aaa")
@@ -478,7 +478,7 @@ ML_OnOff_Exit:
                             End If
                             'CSV形式でファイルに書き込む
                             sw.Write(s)
-                            If y2 > i Then
+                            If LastCol > i Then
                                 sw.Write(","c)
                             End If
                         Next
