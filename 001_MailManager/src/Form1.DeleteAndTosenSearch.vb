@@ -279,10 +279,10 @@ Partial Public Class Form1
         Dim idx As Integer
         Dim id As Integer
 
-        Dim MaidID As String = ""
-        Dim Attachment As String = ""
-        Dim UseNum As String = ""
-        Dim PresentName1 As String = ""
+        Dim PresentName As String = ""
+        Dim PresentName2 As String = ""
+        Dim PresentNameInConfirm As String = ""
+        Dim PresentNameAppPg As String = ""
 
         Try
             Ct = 0
@@ -312,20 +312,20 @@ Partial Public Class Form1
 
                     Do While DR.Read()
 
-                        ' The four columns are passed on in select order under other local names:
-                        ' PRESENT_NAME to MaidID, PRESENT_NAME2 to Attachment, PRESENTNAME_APPPG
-                        ' to PresentName1, PRESENT_NAME_IN_CONFIRM to UseNum.
-                        MaidID = DR(0).ToString
-                        Attachment = DR(1).ToString
-                        PresentName1 = DR(2).ToString
-                        UseNum = DR(3).ToString
+                        ' The four columns are passed on in select order:
+                        ' PRESENT_NAME to PresentName, PRESENT_NAME2 to PresentName2, PRESENTNAME_APPPG
+                        ' to PresentNameAppPg, PRESENT_NAME_IN_CONFIRM to PresentNameInConfirm.
+                        PresentName = DR(0).ToString
+                        PresentName2 = DR(1).ToString
+                        PresentNameAppPg = DR(2).ToString
+                        PresentNameInConfirm = DR(3).ToString
                         Ct = Ct + 1
 
                     Loop
                     DR.Close()
 
                     If Ct >= 1 Then       'レコードを抽出できたなら
-                        ShowMailOubo(MaidID, Attachment, PresentName1, UseNum)
+                        ShowMailOubo(PresentName, PresentName2, PresentNameAppPg, PresentNameInConfirm)
                     End If
                 End If
             ElseIf Ct > 1 Then
