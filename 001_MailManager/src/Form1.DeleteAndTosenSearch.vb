@@ -78,8 +78,8 @@ Partial Public Class Form1
                 Dim ct = 0
                 Dim ct2 = 0
                 ' The same browser control is handed to GetMLPage for every row.
-                Dim myform As System.Windows.Forms.WebBrowser = WebBrowser1.WebBrowser2
-                myform.Show()
+                Dim myBrowser As System.Windows.Forms.WebBrowser = WebBrowser1.WebBrowser2
+                myBrowser.Show()
 
                 ' id, mlurl and mailaddress are not reset per row, so a NULL column keeps the
                 ' value from the previous row, including the ID the DELETE below uses.
@@ -112,7 +112,7 @@ Partial Public Class Form1
 
                             ' Only 0 is counted as a success; 1 and 2 are printed as failures, and
                             ' any other value is neither counted nor printed.
-                            MyResult = GetMLPage(mlurl, mailaddress, myform)
+                            MyResult = GetMLPage(mlurl, mailaddress, myBrowser)
 
                             If MyResult = 0 Then
                                 Debug.Print("success" & mlurl)
@@ -138,7 +138,7 @@ Partial Public Class Form1
                     End Try
 
                 Loop
-                myform.Hide()
+                myBrowser.Hide()
 
                 ' One log line per run, e.g. "<now> 一覧からの削除数:12 ML削除数:3".
                 writer.Write(System.DateTime.Now & " 一覧からの削除数:" & ct & " ML削除数:" & ct2 & vbCrLf)
@@ -381,8 +381,8 @@ Partial Public Class Form1
         '既に開かれている場合はTrueが返る
         '
         'ファイル名を取得
-        Dim vstrDirname As String
-        vstrDirname = fi.Name
+        Dim vstrFileName As String
+        vstrFileName = fi.Name
 
         'ファイルがなければFALSEを返す
         If Not fi.Exists Then
@@ -394,7 +394,7 @@ Partial Public Class Form1
             'リネームは開いている時は例外
             fi.MoveTo(Path.Combine(fi.DirectoryName, fi.Name + ".BK"))
             '元に戻す
-            fi.MoveTo(Path.Combine(fi.DirectoryName, vstrDirname))
+            fi.MoveTo(Path.Combine(fi.DirectoryName, vstrFileName))
 
             Return False
         Catch ex As Exception
@@ -460,8 +460,8 @@ Partial Public Class Form1
             Dim ct = 0
             Dim ct2 = 0
 
-            Dim myform As System.Windows.Forms.WebBrowser = WebBrowser1.WebBrowser2
-            myform.Show()
+            Dim myBrowser As System.Windows.Forms.WebBrowser = WebBrowser1.WebBrowser2
+            myBrowser.Show()
 
             Do While DR.Read()
                 Try
@@ -482,7 +482,7 @@ Partial Public Class Form1
                         End If
 
                         'ML解除
-                        MyResult = GetMLPage(mlurl, mailaddress, myform)
+                        MyResult = GetMLPage(mlurl, mailaddress, myBrowser)
 
                         If MyResult = 0 Then
                             Debug.Print("success" & mlurl)
@@ -509,7 +509,7 @@ Partial Public Class Form1
             Loop
 
             '掲載HIDE
-            myform.Hide()
+            myBrowser.Hide()
 
             'log出力
             Connection.Close()
