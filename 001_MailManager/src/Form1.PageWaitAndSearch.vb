@@ -14,10 +14,10 @@ Partial Public Class Form1
     Private Function GetMLPage2(ByVal MailAddress As String, ByRef objIE As Object, ByVal StopOrStart As String)
         Dim objInput As Object
         Dim objInput2 As Object
-        Dim WC_OK As Byte
-        Dim WC_Data As Byte = 10
-        Dim MLSeigen As Boolean
-        WC_OK = 0
+        Dim RadioSet As Byte
+        Dim ResultCode As Byte = 10
+        Dim PageLoaded As Boolean
+        RadioSet = 0
         Try
 
             For Each objInput In objIE.Document.GetElementsByTagName("INPUT")
@@ -29,17 +29,17 @@ Partial Public Class Form1
                         objInput.SetAttribute("value", "ROgb5PVh0VPBMbCUL4ps")
                         Debug.Print("outer=" & objInput.innertext)
                         Debug.Print("outer=" & objInput.name)
-                        WC_OK = 1
+                        RadioSet = 1
                         Exit For
                     ElseIf StopOrStart = "Stop" Then
                         objInput.SetAttribute("value", "OFF")
-                        WC_OK = 1
+                        RadioSet = 1
                     End If
                     Debug.Print(MailAddress)
                 End If
             Next
 
-            If WC_OK = 1 Then
+            If RadioSet = 1 Then
                 For Each objInput2 In objIE.Document.GetElementsByTagName("INPUT")
                     ' The submit button is found by its caption "更新". If no such button exists,
                     ' nothing is clicked, but the waits and message checks below still run.
@@ -54,21 +54,21 @@ Partial Public Class Form1
 
                 ' The extra 5 seconds are added only when the signal arrived. On a 120 second
                 ' timeout the messages are checked at once.
-                MLSeigen = WaitLoop(objIE, 120)
+                PageLoaded = WaitLoop(objIE, 120)
 
-                If MLSeigen = True Then
+                If PageLoaded = True Then
                     WasteTime(5)
                 End If
 
                 ' The checks run in this order and the first matching message decides the code.
                 If GetTRInfo2(objIE, "変更を受け付けました。") >= 1 Then
-                    WC_Data = 0
+                    ResultCode = 0
                 ElseIf GetTRInfo2(objIE, "入力エラー ") >= 1 Then
-                    WC_Data = 1
+                    ResultCode = 1
                 ElseIf GetTRInfo2(objIE, "入力されたメールアドレスは、すでに登録されています。") >= 1 Then
-                    WC_Data = 2
+                    ResultCode = 2
                 ElseIf GetTRInfo2(objIE, "ページが表示できません") >= 1 Then
-                    WC_Data = 3
+                    ResultCode = 3
                 End If
 
 
@@ -79,7 +79,7 @@ Partial Public Class Form1
             Debug.Print(ex.Message)
         End Try
 
-        Return WC_Data
+        Return ResultCode
 
     End Function
     ''' <summary>
