@@ -283,7 +283,7 @@ ML_OnOff_Exit:
         If Clicked = 1 Then
             WasteTime(1)
             ' The WaitLoop result is ignored; the 3-unit wait after it runs either way.
-            If WaitLoop(ObjIE, 120) = False Then
+            If WaitLoop(ObjIE, WAIT_TIME) = False Then
             End If
             WasteTime(3)
         Else

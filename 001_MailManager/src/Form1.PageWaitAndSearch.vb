@@ -54,7 +54,7 @@ Partial Public Class Form1
 
                 ' The extra 5 seconds are added only when the signal arrived. On a 120 second
                 ' timeout the messages are checked at once.
-                PageLoaded = WaitLoop(objIE, 120)
+                PageLoaded = WaitLoop(objIE, WAIT_TIME)
 
                 If PageLoaded = True Then
                     WasteTime(5)
@@ -108,7 +108,7 @@ Partial Public Class Form1
     Private Function SeniWait(ByRef objIE As Object)
         SeniWait = ""
         WasteTime(3)
-        If WaitLoop(objIE, 120) = False Then
+        If WaitLoop(objIE, WAIT_TIME) = False Then
             SeniWait = "楽天トラベルトップ画面が出ません"
             Throw New ApplicationException(SeniWait)
         End If

@@ -276,7 +276,7 @@ Partial Public Class Form1
             ' up to about 60 seconds in total.
             If IDPasswordSet = False Then
                 WasteTime(2) 'no reason
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     ReturnVal = 1
                     Exit Do
                 End If
@@ -337,7 +337,7 @@ Partial Public Class Form1
             If CommandExe = 1 Then
 
                 WasteTime(2) 'no reason
-                If WaitLoop(objIE, 120) = False Then
+                If WaitLoop(objIE, WAIT_TIME) = False Then
                     ReturnVal = 1
                 End If
                 WasteTime(2) 'no reason
