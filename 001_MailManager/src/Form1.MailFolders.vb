@@ -40,7 +40,7 @@ Partial Public Class Form1
     End Sub
     Private Sub CreateMailFolderList(ByRef TargetCombo As System.Windows.Forms.ComboBox)
 
-        Dim AccountKey, SysMgm, d, files, file
+        Dim AccountKey, IdentitiesKey, d, files, file
 
         Dim MailFolderName As String = ""
 
@@ -86,10 +86,10 @@ Partial Public Class Form1
 
         objReg = GetObject("winmgmts:{impersonationLevel=impersonate}!\\" & CompName & "\root\default:StdRegProv")
 
-        SysMgm = "Identities"
+        IdentitiesKey = "Identities"
 
         ' &H80000001 is HKEY_CURRENT_USER, so only the current user's identities are enumerated.
-        objReg.EnumKey(&H80000001, SysMgm, AccountKey)
+        objReg.EnumKey(&H80000001, IdentitiesKey, AccountKey)
 
         ' The last non-empty identity key wins when more than one exists. Without the Identities
         ' key AccountKey stays empty and the mail folder is not found.
@@ -304,7 +304,7 @@ Partial Public Class Form1
         Dim Body As String
 
         Dim ShopName As String
-        Dim RefereeDate As String
+        Dim OuboKikan As String
 
         Dim PresentName As String
         Dim UketsukeNo As String
@@ -394,11 +394,11 @@ Partial Public Class Form1
                     Debug.Print(ShopName)
 
                     PresentName = GetPointData("[商品名]", Body)
-                    RefereeDate = GetPointData("[応募期間]", Body)
+                    OuboKikan = GetPointData("[応募期間]", Body)
                     ' These throw ApplicationException on an unparsable period, which ends the
                     ' whole scan in the Catch below.
-                    Dim OuboKikanFrom As String = SplitDataByLetter("From", "～", RefereeDate)
-                    Dim OuboKikanTo As String = SplitDataByLetter("To", "～", RefereeDate)
+                    Dim OuboKikanFrom As String = SplitDataByLetter("From", "～", OuboKikan)
+                    Dim OuboKikanTo As String = SplitDataByLetter("To", "～", OuboKikan)
                     UketsukeNo = GetPointData("[受付番号]", Body)
                     Dim OuboDate As String = GetPointData("[日時]", Body)
 

@@ -16,7 +16,7 @@ Partial Public Class Form1
                                            ByVal MailFolder As String, ByVal FilePath As String, _
                                             ByRef IsDataEmpty As Boolean)
         Dim CurrentAdr As Integer
-        Dim RecordLen As Integer
+        Dim MarkerState As Integer
         Dim Fi As System.IO.FileInfo
         Dim AdrNext As Integer = 4
         Dim ii As Integer
@@ -27,11 +27,11 @@ Partial Public Class Form1
         FileOpen(FileNum, FilePath & MailFolder & ".dbx", OpenMode.Random, OpenAccess.Default, OpenShare.Default, 1)
         ' The scan starts at &HEAD0 + 4, which is 60112 + 4 = 60116.
         CurrentAdr = &HEAD0
-        RecordLen = 0
+        MarkerState = 0
         CurrentAdr = CurrentAdr + AdrNext
 
         'RETURNパスフォーマット　本文等
-        Do Until RecordLen = 2 Or CurrentAdr > FileSize - 256
+        Do Until MarkerState = 2 Or CurrentAdr > FileSize - 256
             ' Only addresses where GetVal returns the address itself are candidates. The 4-byte
             ' step keeps the scan aligned.
             Do Until CurrentAdr = GetVal(True, FileNum, CurrentAdr, tmpByte, 4, FileSize) Or CurrentAdr > FileSize - 256
@@ -46,19 +46,19 @@ Partial Public Class Form1
                 ii = ii + 1
             Loop
 
-            RecordLen = 1
-            If RecordLen = 1 Then
-                ' On a match, RecordLen = 2 ends the outer loop. Otherwise the search moves 4
+            MarkerState = 1
+            If MarkerState = 1 Then
+                ' On a match, MarkerState = 2 ends the outer loop. Otherwise the search moves 4
                 ' bytes on and resumes.
                 If tmpByte(0) = 82 And tmpByte(1) = 101 And tmpByte(2) = 116 And tmpByte(3) = 117 And tmpByte(4) = 114 And tmpByte(5) = 110 And tmpByte(6) = 45 And tmpByte(7) = 80 And tmpByte(8) = 97 And tmpByte(9) = 116 And tmpByte(10) = 104 And tmpByte(11) = 58 Then
-                    RecordLen = 2
+                    MarkerState = 2
                 Else
                     CurrentAdr = CurrentAdr + AdrNext
-                    RecordLen = 0
+                    MarkerState = 0
                 End If
             Else
                 CurrentAdr = CurrentAdr + AdrNext
-                RecordLen = 0
+                MarkerState = 0
             End If
             Debug.Print("adr_1024=" & CurrentAdr)
         Loop
@@ -395,7 +395,7 @@ BreakHere:
         Dim MailTitle As String
         Dim MailBody As String
         Dim MailAddress As String = ""
-        Dim SMTPServer As Boolean = False
+        Dim SMTPServerMatched As Boolean = False
         Dim FilePathTemp As String = ""
         Dim MailArrivalDate As String = ""
         Dim DateFromStr1 As DateTime
@@ -438,7 +438,7 @@ BreakHere:
                     MailBody = GetOneMsg(CurrentAdr, FileNum, 30, FileSize)
                     MailTitle = GetTitle(MailBody)
                     MailAddress = GetMailAddress(MailBody)
-                    SMTPServer = GetSMTPServer(MailBody, ".travel.rakuten.co.jp")
+                    SMTPServerMatched = GetSMTPServer(MailBody, ".travel.rakuten.co.jp")
                     MailArrivalDate = GetMailArrivalDate(MailBody)
                     MailBody = GetBody(MailBody)
                     If InStr(1, MailBody, "=1B$B") > 0 And InStr(1, MailBody, "=1B(B") > 0 Then
@@ -460,7 +460,7 @@ BreakHere:
                         DateFromStr1 = DateTime.Parse(Me.DateTimePicker3.Text)
                         strDateFromSeek = DateFromStr1.ToString("yyyy-MM-dd HH:mm:ss")
 
-                        If SMTPServer And Len(MailBody) <= DataSize And (MailAddressToSearch = "全メールアドレス" _
+                        If SMTPServerMatched And Len(MailBody) <= DataSize And (MailAddressToSearch = "全メールアドレス" _
                            Or MailAddressToSearch = MailAddress) _
                            And CDate(strDateFromSeek) <= CDate(MailArrivalDate) Then
                             NumOfRecord = NumOfRecord + 1
