@@ -342,9 +342,7 @@ BreakHere:
         Dim lngResult As Integer
         Dim strResult As String
         Dim strSeekWords(10) As String
-        Dim strBeforeSeek As String
         strResult = ""
-        strBeforeSeek = ""
         strSeekWords(0) = "http://item.rakuten.co.jp/"
         strSeekWords(1) = "http://present.item.rakuten.co.jp/"
         strSeekWords(2) = "http://www.rakuten.ne.jp/gold/"
