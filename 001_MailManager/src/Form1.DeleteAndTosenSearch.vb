@@ -312,9 +312,9 @@ Partial Public Class Form1
 
                     Do While DR.Read()
 
-                        ' The four columns are passed on in select order:
-                        ' PRESENT_NAME to PresentName, PRESENT_NAME2 to PresentName2, PRESENTNAME_APPPG
-                        ' to PresentNameAppPg, PRESENT_NAME_IN_CONFIRM to PresentNameInConfirm.
+                        ' The four columns are passed on in select order: PRESENT_NAME to
+                        ' PresentName, PRESENT_NAME2 to PresentName2, PRESENTNAME_APPPG to
+                        ' PresentNameAppPg, PRESENT_NAME_IN_CONFIRM to PresentNameInConfirm.
                         PresentName = DR(0).ToString
                         PresentName2 = DR(1).ToString
                         PresentNameAppPg = DR(2).ToString

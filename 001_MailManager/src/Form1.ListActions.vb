@@ -428,7 +428,8 @@ ML_OnOff_Exit:
 
                 '１行目
                 ColCount = DataGridView1.ColumnCount
-                ' LastCol is the index of the last column, so no comma is written after the last field.
+                ' LastCol is the index of the last column, so no comma is written after the last
+                ' field.
                 Dim LastCol As Integer = ColCount - 1
                 ' The header names the 12 query columns. Data rows have ColumnCount - 1 fields,
                 ' skipping the tick column.

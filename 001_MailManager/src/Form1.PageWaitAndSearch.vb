@@ -115,9 +115,10 @@ Partial Public Class Form1
         WasteTime(3)
     End Function
     ''' <summary>
-    ''' Polls every 10 ms, pumping messages, until PageLoadState becomes 888 or WaitTime seconds pass. It
-    ''' returns False only on timeout, and throws when the browser window has been closed. It then
-    ''' resets PageLoadState to 0 so the next call waits for a fresh signal rather than a stale one.
+    ''' Polls every 10 ms, pumping messages, until PageLoadState becomes 888 or WaitTime seconds
+    ''' pass. It returns False only on timeout, and throws when the browser window has been closed.
+    ''' It then resets PageLoadState to 0 so the next call waits for a fresh signal rather than a
+    ''' stale one.
     ''' </summary>
     Private Function WaitLoop(ByRef objIE As Object, ByVal WaitTime As Single)
         Dim StartTime As Date = Date.Now()

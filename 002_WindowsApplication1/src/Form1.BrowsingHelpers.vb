@@ -13,7 +13,8 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Pumps Windows messages every 10 ms so the form stays responsive while it waits. Returns True
-    ''' if PageLoadState reaches 888 within WaitTime seconds and False on timeout; objIE is not read.
+    ''' if PageLoadState reaches 888 within WaitTime seconds and False on timeout; objIE is not
+    ''' read.
     ''' </summary>
     Private Function WaitLoop(ByRef objIE As Object, WaitTime As Single)
 
@@ -425,9 +426,9 @@ Partial Public Class Form1
 
             'ページ送りの一覧件数
             For Each objCells In objIE.Document.GetElementsByTagName("span")
-                ' Reads the shown range from text like "1～20件表示". The number before ～ becomes RangeFrom
-                ' and the number between ～ and 件表示 becomes RangeTo, so Retc = 20 - 1 + 1 = 20 expected
-                ' entries.
+                ' Reads the shown range from text like "1～20件表示". The number before ～ becomes
+                ' RangeFrom and the number between ～ and 件表示 becomes RangeTo, so Retc = 20 - 1 + 1 =
+                ' 20 expected entries.
                 If Mid(Trim(objCells.outerhtml), 1, Len("<span class=blackspan")) = "<SPAN class=blackspan" Then
                     TildePos = InStr(1, objCells.outertext, "～")
                     KenPos = InStr(1, objCells.outertext, "件表示")

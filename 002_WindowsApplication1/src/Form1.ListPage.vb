@@ -48,9 +48,9 @@ Partial Public Class Form1
                     Throw New ApplicationException("一覧画面　エラー発生")
                 End If
 
-                ' The first span whose outerHTML starts with the blackspan class holds text such
-                ' as "31～60件表示". With that text, FromPos is 3 and ToPos is 6, so the range is parsed as 31
-                ' to 60. The comparison uses an upper-case tag because the browser returns tags
+                ' The first span whose outerHTML starts with the blackspan class holds text such as
+                ' "31～60件表示". With that text, FromPos is 3 and ToPos is 6, so the range is parsed as
+                ' 31 to 60. The comparison uses an upper-case tag because the browser returns tags
                 ' that way. A non-numeric range makes Integer.Parse throw, and that ends up in the
                 ' Catch.
                 For Each elem As Object In objIE.Document.GetElementsByTagName("span")
